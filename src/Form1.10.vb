@@ -1,0 +1,486 @@
+Imports System.IO.Ports
+
+
+Partial Public Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Private Sub AMR130RrateClose()
+        Timer1.Stop()
+        ' Incremented before validation, so the total can exceed counts + ercrc + lost + other.
+        count += 1
+        Dim strArray() As String
+        Dim Receivedata(512) As Byte
+        Dim CRCCheck(2) As Byte
+        ' The fixed tail fields are appended after the typed comma-separated values; each field
+        ' must be a whole number 0-255 to fit a Byte.
+        strArray = Split(TextBox550.Text + ",5,0,56,255,0", ",")
+        If strArray.Length <= 1 Then
+            TextBox548.Text = ""
+            TextBox548.Text = "Please Enter right msg"
+            Exit Sub
+        End If
+        ' Timer1 restarts only after the message is accepted; on the early exit above it stays
+        ' stopped.
+        Timer1.Start()
+        Dim sendlen As Integer = strArray.Length
+        ' The array has sendlen + 2 slots, and all of them are written, so the frame is the fields
+        ' plus two trailing bytes.
+        Dim Sendata(sendlen + 1) As Byte
+        For temp = 0 To strArray.Length - 1
+            ' The implicit String-to-Byte conversion throws on text or values above 255; this is
+            ' outside the Try, so such input is not counted in other.
+            Sendata(temp) = strArray(temp)
+        Next
+        Me.CRC.GetCRC(Sendata, sendlen)
+        ' PortName cannot be changed while the port is open, so the port is closed before it is
+        ' reconfigured.
+        If RS232.IsOpen Then RS232.Close()
+        Try
+            RS232.PortName = ComboBox114.Text
+            ' The rate and timeout come from combo box text through implicit conversion;
+            ' non-numeric text throws and is counted as Other.
+            RS232.BaudRate = ComboBox113.Text
+            RS232.DataBits = 8
+            RS232.Parity = Parity.None
+            RS232.StopBits = StopBits.One
+            ' ReadTimeout is in milliseconds. A silent module makes the first Read throw
+            ' TimeoutException, which is counted in lost.
+            RS232.ReadTimeout = ComboBox127.Text
+            RS232.Open()
+            RS232.Write(Sendata, 0, Sendata.Length)
+            Dim bytesread, TotalRecv As Integer
+            bytesread = 0
+            TotalRecv = 0
+            Do
+                ' Each read asks for up to 30 bytes at the running offset. Offset + 30 must fit
+                ' the 513-byte buffer, so a reply longer than about 483 bytes throws and is
+                ' counted as Other.
+                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
+                TotalRecv = TotalRecv + bytesread
+                ' The reply is treated as complete when nothing more is buffered after a pause. At
+                ' 1200 baud with 8N1, about 120 bytes/s arrive, so 100 ms covers about 12 byte
+                ' times.
+                If bytesread > 0 Then
+                    ' The text is compared as a number. The pause follows the rate selected in
+                    ' ComboBox113, not the rate actually set on the port.
+                    If ComboBox113.Text <= 2400 Then
+                        Me.CRC.TimeDelay(100)
+                    Else
+                        Me.CRC.TimeDelay(50)
+                    End If
+                    bytesread = RS232.BytesToRead
+                    If bytesread = 0 Then
+                        Exit Do
+                    End If
+                End If
+            Loop
+            Dim badcrc As Boolean
+            ' A True result leads to the Right CRC branch. Only CRCCheck(0) and CRCCheck(1) are
+            ' shown.
+            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            TextBox548.Text = ""
+            If badcrc Then
+                'Good to include CRC in data
+                Button2.BackColor = Color.Green
+                TextBox548.ForeColor = Color.Black
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text += "(Right CRC)"
+                counts += 1
+            Else
+                Button2.BackColor = Color.Red
+                TextBox548.ForeColor = Color.Red
+                TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                ercrc += 1
+            End If
+            ' The port is closed after every exchange so the next call can change its settings.
+            RS232.Close()
+        Catch ex As TimeoutException
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            Button1.BackColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Read Timeout"
+            lost = lost + 1
+        Catch ex As Exception
+            Button2.BackColor = Color.Red
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Other"
+            other = other + 1
+        End Try
+    End Sub
+
+
+    ''' <summary>
+    ''' Button2 starts Timer2 at a 900 ms interval and resets FUN and seq for it.
+    ''' </summary>
+    Private Sub Button2_Click(sender As System.Object, e As System.EventArgs) Handles Button2.Click
+        Timer2.Start()
+        Timer2.Interval = 900
+        FUN = 6
+        seq = 0
+    End Sub
+
+    Private Sub ComboBox5_SelectedIndexChanged(sender As System.Object, e As System.EventArgs) Handles ComboBox5.SelectedIndexChanged
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Probes the module at a fixed 1200 baud with a different fixed tail. The reply is handled
+    ''' like AMR130RrateClose, but none of the counters change.
+    ''' </summary>
+    Private Sub BR121()
+        Timer1.Stop()
+        Dim strArray() As String
+        Dim Receivedata(512) As Byte
+        Dim CRCCheck(2) As Byte
+        ' This tail differs from the one AMR130RrateClose appends, so the probe sends a different
+        ' frame.
+        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If strArray.Length <= 1 Then
+            TextBox548.Text = ""
+            TextBox548.Text = "Please Enter right msg"
+            Exit Sub
+        End If
+        Timer1.Start()
+        Dim sendlen As Integer = strArray.Length
+        Dim Sendata(sendlen + 1) As Byte
+        For temp = 0 To strArray.Length - 1
+            Sendata(temp) = strArray(temp)
+        Next
+        Me.CRC.GetCRC(Sendata, sendlen)
+        If RS232.IsOpen Then RS232.Close()
+        Try
+            RS232.PortName = ComboBox114.Text
+            ' The rate is fixed here, whatever ComboBox113 shows.
+            RS232.BaudRate = 1200
+            RS232.DataBits = 8
+            RS232.Parity = Parity.None
+            RS232.StopBits = StopBits.One
+            RS232.ReadTimeout = ComboBox127.Text
+
+            RS232.Open()
+            RS232.Write(Sendata, 0, Sendata.Length)
+            Dim bytesread, TotalRecv As Integer
+            bytesread = 0
+            TotalRecv = 0
+            Do
+                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
+                TotalRecv = TotalRecv + bytesread
+                If bytesread > 0 Then
+                    If ComboBox113.Text <= 2400 Then
+                        Me.CRC.TimeDelay(100)
+                    Else
+                        Me.CRC.TimeDelay(50)
+                    End If
+                    bytesread = RS232.BytesToRead
+                    If bytesread = 0 Then
+                        Exit Do
+                    End If
+                End If
+            Loop
+            Dim badcrc As Boolean
+            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            TextBox548.Text = ""
+            If badcrc Then
+                'Good to include CRC in data
+                TextBox548.ForeColor = Color.Black
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text += "(Right CRC)"
+                ' Timer2 stops only on a valid reply; a bad CRC, timeout or other error leaves it
+                ' running.
+                Timer2.Stop()
+
+                ' A valid reply at this rate selects entry 3 in ComboBox113.
+                ComboBox113.SelectedIndex = 3
+            Else
+                TextBox548.ForeColor = Color.Red
+                TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+            End If
+            RS232.Close()
+        Catch ex As TimeoutException
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Read Timeout"
+        Catch ex As Exception
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Other"
+        End Try
+    End Sub
+    ''' <summary>
+    ''' This method repeats BR121 step for step: same 1200 baud, same tail and same result handling.
+    ''' </summary>
+    Private Sub BR122()
+        Timer1.Stop()
+        Dim strArray() As String
+        Dim Receivedata(512) As Byte
+        Dim CRCCheck(2) As Byte
+        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If strArray.Length <= 1 Then
+            TextBox548.Text = ""
+            TextBox548.Text = "Please Enter right msg"
+            Exit Sub
+        End If
+        Timer1.Start()
+        Dim sendlen As Integer = strArray.Length
+        Dim Sendata(sendlen + 1) As Byte
+        For temp = 0 To strArray.Length - 1
+            Sendata(temp) = strArray(temp)
+        Next
+        Me.CRC.GetCRC(Sendata, sendlen)
+        If RS232.IsOpen Then RS232.Close()
+        Try
+            RS232.PortName = ComboBox114.Text
+            RS232.BaudRate = 1200
+            RS232.DataBits = 8
+            RS232.Parity = Parity.None
+            RS232.StopBits = StopBits.One
+            RS232.ReadTimeout = ComboBox127.Text
+
+            RS232.Open()
+            RS232.Write(Sendata, 0, Sendata.Length)
+            Dim bytesread, TotalRecv As Integer
+            bytesread = 0
+            TotalRecv = 0
+            Do
+                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
+                TotalRecv = TotalRecv + bytesread
+                If bytesread > 0 Then
+                    If ComboBox113.Text <= 2400 Then
+                        Me.CRC.TimeDelay(100)
+                    Else
+                        Me.CRC.TimeDelay(50)
+                    End If
+                    bytesread = RS232.BytesToRead
+                    If bytesread = 0 Then
+                        Exit Do
+                    End If
+                End If
+            Loop
+            Dim badcrc As Boolean
+            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            TextBox548.Text = ""
+            If badcrc Then
+                'Good to include CRC in data
+                TextBox548.ForeColor = Color.Black
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text += "(Right CRC)"
+                Timer2.Stop()
+
+                ComboBox113.SelectedIndex = 3
+            Else
+                TextBox548.ForeColor = Color.Red
+                TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+            End If
+            RS232.Close()
+        Catch ex As TimeoutException
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Read Timeout"
+        Catch ex As Exception
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Other"
+        End Try
+    End Sub
+    ''' <summary>
+    ''' This method repeats BR121 step for step: same 1200 baud, same tail and same result handling.
+    ''' </summary>
+    Private Sub BR123()
+        Timer1.Stop()
+        Dim strArray() As String
+        Dim Receivedata(512) As Byte
+        Dim CRCCheck(2) As Byte
+        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If strArray.Length <= 1 Then
+            TextBox548.Text = ""
+            TextBox548.Text = "Please Enter right msg"
+            Exit Sub
+        End If
+        Timer1.Start()
+        Dim sendlen As Integer = strArray.Length
+        Dim Sendata(sendlen + 1) As Byte
+        For temp = 0 To strArray.Length - 1
+            Sendata(temp) = strArray(temp)
+        Next
+        Me.CRC.GetCRC(Sendata, sendlen)
+        If RS232.IsOpen Then RS232.Close()
+        Try
+            RS232.PortName = ComboBox114.Text
+            RS232.BaudRate = 1200
+            RS232.DataBits = 8
+            RS232.Parity = Parity.None
+            RS232.StopBits = StopBits.One
+            RS232.ReadTimeout = ComboBox127.Text
+
+            RS232.Open()
+            RS232.Write(Sendata, 0, Sendata.Length)
+            Dim bytesread, TotalRecv As Integer
+            bytesread = 0
+            TotalRecv = 0
+            Do
+                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
+                TotalRecv = TotalRecv + bytesread
+                If bytesread > 0 Then
+                    If ComboBox113.Text <= 2400 Then
+                        Me.CRC.TimeDelay(100)
+                    Else
+                        Me.CRC.TimeDelay(50)
+                    End If
+                    bytesread = RS232.BytesToRead
+                    If bytesread = 0 Then
+                        Exit Do
+                    End If
+                End If
+            Loop
+            Dim badcrc As Boolean
+            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            TextBox548.Text = ""
+            If badcrc Then
+                'Good to include CRC in data
+                TextBox548.ForeColor = Color.Black
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text += "(Right CRC)"
+                Timer2.Stop()
+
+                ComboBox113.SelectedIndex = 3
+            Else
+                TextBox548.ForeColor = Color.Red
+                TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+            End If
+            RS232.Close()
+        Catch ex As TimeoutException
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Read Timeout"
+        Catch ex As Exception
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Other"
+        End Try
+    End Sub
+    ''' <summary>
+    ''' Same probe as BR121 at a fixed 2400 baud; a valid reply selects entry 2 in ComboBox113.
+    ''' </summary>
+    Private Sub BR241()
+        Timer1.Stop()
+        Dim strArray() As String
+        Dim Receivedata(512) As Byte
+        Dim CRCCheck(2) As Byte
+        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If strArray.Length <= 1 Then
+            TextBox548.Text = ""
+            TextBox548.Text = "Please Enter right msg"
+            Exit Sub
+        End If
+        Timer1.Start()
+        Dim sendlen As Integer = strArray.Length
+        Dim Sendata(sendlen + 1) As Byte
+        For temp = 0 To strArray.Length - 1
+            Sendata(temp) = strArray(temp)
+        Next
+        Me.CRC.GetCRC(Sendata, sendlen)
+        If RS232.IsOpen Then RS232.Close()
+        Try
+            RS232.PortName = ComboBox114.Text
+            RS232.BaudRate = 2400
+            RS232.DataBits = 8
+            RS232.Parity = Parity.None
+            RS232.StopBits = StopBits.One
+            RS232.ReadTimeout = ComboBox127.Text
+
+            RS232.Open()
+            RS232.Write(Sendata, 0, Sendata.Length)
+
+            Dim bytesread, TotalRecv As Integer
+            bytesread = 0
+            TotalRecv = 0
+            Do
+                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
+                TotalRecv = TotalRecv + bytesread
+                If bytesread > 0 Then
+                    If ComboBox113.Text <= 2400 Then
+                        Me.CRC.TimeDelay(100)
+                    Else
+                        Me.CRC.TimeDelay(50)
+                    End If
+                    bytesread = RS232.BytesToRead
+                    If bytesread = 0 Then
+                        Exit Do
+                    End If
+                End If
+            Loop
+            Dim badcrc As Boolean
+            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            TextBox548.Text = ""
+            If badcrc Then
+                'Good to include CRC in data
+                TextBox548.ForeColor = Color.Black
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text += "(Right CRC)"
+                Timer2.Stop()
+
+                ComboBox113.SelectedIndex = 2
+            Else
+                TextBox548.ForeColor = Color.Red
+                TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
+                For temp = 0 To TotalRecv - 1
+                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                Next
+                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+            End If
+            RS232.Close()
+        Catch ex As TimeoutException
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Read Timeout"
+        Catch ex As Exception
+            RS232.Close()
+            TextBox548.Text = ""
+            TextBox548.ForeColor = Color.Red
+            TextBox548.Text = TextBox548.Text + "Other"
+        End Try
+    End Sub
+
+End Class
