@@ -4,7 +4,29 @@ Imports System.IO.Ports
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
+    Private Sub AMR130RrateOpen()
+        AMR130Rrate(",5,0,56,0,0")
+    End Sub
+
+    ''' <summary>
+    ''' Writes the Pulse Rate in ComboBox3 as 16 bits, high byte first, the way ReadRate reads it
+    ''' back. Both timers are stopped for the call, as in AMR130WrAdd.
+    ''' </summary>
+    Private Sub AMR130RrateWrite()
+        Timer2.Stop()
+        AMR130Rrate(",16,0,56,0,1,2," & (ComboBox3.Text \ 256) & "," & (ComboBox3.Text Mod 256))
+        Timer2.Start()
+    End Sub
+
     Private Sub AMR130RrateClose()
+        AMR130Rrate(",5,0,56,255,0")
+    End Sub
+
+    ''' <summary>
+    ''' Sends the address fields followed by tail, reads one reply and reports it on Button2 and the
+    ''' counters.
+    ''' </summary>
+    Private Sub AMR130Rrate(ByVal tail As String)
         Timer1.Stop()
         ' Incremented before validation, so the total can exceed counts + ercrc + lost + other.
         count += 1
@@ -13,7 +35,7 @@ Partial Public Class Form1
         Dim CRCCheck(2) As Byte
         ' The fixed tail fields are appended after the typed comma-separated values; each field
         ' must be a whole number 0-255 to fit a Byte.
-        strArray = Split(TextBox550.Text + ",5,0,56,255,0", ",")
+        strArray = Split(TextBox550.Text + tail, ",")
         If strArray.Length <= 1 Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
@@ -105,7 +127,7 @@ Partial Public Class Form1
             RS232.Close()
             TextBox548.Text = ""
             TextBox548.ForeColor = Color.Red
-            Button1.BackColor = Color.Red
+            Button2.BackColor = Color.Red
             TextBox548.Text = TextBox548.Text + "Read Timeout"
             lost = lost + 1
         Catch ex As Exception

@@ -4,9 +4,9 @@ Partial Public Class Form1
 
 #Region " VAR"
 
-    Dim RS232 As System.IO.Ports.SerialPort
+    Dim RS232 As New System.IO.Ports.SerialPort
 
-    Dim CRC As CRC
+    Dim CRC As New CRC
     ''' <summary>
     ''' Index of the next step in the list chosen by FUN. The start buttons reset it to 0.
     ''' </summary>
