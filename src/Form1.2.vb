@@ -313,6 +313,15 @@ Partial Public Class Form1
         seq = 0
     End Sub
 
+    Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+        ' 使用开始节拍器
+        Timer2.Start()
+        ' 设置时间间隔
+        Timer2.Interval = 1000
+        FUN = 5
+        seq = 0
+    End Sub
+
     ''' <summary>
     ''' Each tick runs one step. The Windows Forms timer ticks on the UI thread, so a step waiting
     ''' on a read timeout delays the next tick and blocks the form meanwhile. Steps are Subs with no

@@ -635,5 +635,30 @@ Partial Public Class Form1
 
     End Sub
 
+    ''' <summary>
+    ''' Puts the module's settings back to the ones the form starts with, on the US band, and writes
+    ''' them to the module as Set does.
+    ''' </summary>
+    Private Sub Button397_Click(sender As Object, e As EventArgs) Handles Button397.Click
+        TextBox547.Text = "0"
+        TextBox545.Text = "0"
+        ' 9600bps, 8N1, 2.4Kbps, 240Bytes, 30dBm and 2000ms; the other lists on their first item.
+        ComboBox122.SelectedIndex = 3
+        ComboBox120.SelectedIndex = 0
+        ComboBox121.SelectedIndex = 2
+        ComboBox119.SelectedIndex = 0
+        ComboBox116.SelectedIndex = 0
+        ComboBox117.SelectedIndex = 3
+        ComboBox118.SelectedIndex = 0
+        ComboBox123.SelectedIndex = 0
+        ComboBox124.SelectedIndex = 0
+        ComboBox125.SelectedIndex = 0
+        ComboBox126.SelectedIndex = 0
+        ComboBox115.SelectedIndex = 0
+        ' Channel 65, 915.125 MHz, the item RadioButton6_CheckedChanged selects.
+        RadioButton6.Checked = True
+        ComboBox5.SelectedIndex = 13
+        Button398.PerformClick()
+    End Sub
 
 End Class

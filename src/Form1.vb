@@ -59,6 +59,19 @@ Partial Public Class Form1
         Timer1.Start()
         Timer1.Interval = 1600
     End Sub
+
+    ''' <summary>
+    ''' Lists the machine's serial ports again when they have changed, keeping the port that the
+    ''' user chose or typed.
+    ''' </summary>
+    Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
+        Dim ports As String() = My.Computer.Ports.SerialPortNames.ToArray()
+        If ports.Length = ComboBox114.Items.Count AndAlso ports.All(AddressOf ComboBox114.Items.Contains) Then Exit Sub
+        Dim port As String = ComboBox114.Text
+        ComboBox114.Items.Clear()
+        ComboBox114.Items.AddRange(ports)
+        ComboBox114.Text = port
+    End Sub
    
     Private Sub Button402_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button402.Click
         Timer2.Start()

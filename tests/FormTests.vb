@@ -15,4 +15,16 @@ Public Class FormTests
                    Assert.Equal(Sorted(SerialPort.GetPortNames()), Sorted(Find(Of ComboBox)(form, "ComboBox114").Items))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub ATimer1TickKeepsATypedPortAndListsTheMachinesPorts()
+        OnForm(Sub(form)
+                   Dim ports As ComboBox = Find(Of ComboBox)(form, "ComboBox114")
+                   ports.Items.Add("/dev/gone")
+                   ports.Text = "/tmp/typed"
+                   Pump(Function() Not ports.Items.Contains("/dev/gone"), 10)
+                   Assert.Equal("/tmp/typed", ports.Text)
+                   Assert.Equal(Sorted(SerialPort.GetPortNames()), Sorted(ports.Items))
+               End Sub)
+    End Sub
 End Class

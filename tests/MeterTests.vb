@@ -96,6 +96,25 @@ Public Class MeterTests
     End Sub
 
     <Fact>
+    Public Sub ResetWritesTheStartingSettings()
+        OnMeter(Sub(form)
+                    Connect(form)
+                    Find(Of RadioButton)(form, "RadioButton8").Checked = True
+                    Find(Of ComboBox)(form, "ComboBox5").SelectedIndex = 20
+                    Find(Of TextBox)(form, "TextBox547").Text = "300"
+                    Find(Of ComboBox)(form, "ComboBox121").SelectedIndex = 4
+                    Click(form, "Button398")
+                    Click(form, "Button397")
+                    Find(Of TextBox)(form, "TextBox547").Text = ""
+                    Click(form, "Button399")
+                    Assert.Equal("0", Text(form, "TextBox547"))
+                    Assert.StartsWith("65 ", Text(form, "ComboBox5"))
+                    Assert.Equal(2, Index(form, "ComboBox121"))
+                    Assert.Equal(3, Index(form, "ComboBox117"))
+                End Sub)
+    End Sub
+
+    <Fact>
     Public Sub DisconnectReturnsToTheMeter()
         OnMeter(Sub(form)
                     Connect(form)
