@@ -314,9 +314,7 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        ' 使用开始节拍器
         Timer2.Start()
-        ' 设置时间间隔
         Timer2.Interval = 1000
         FUN = 5
         seq = 0
