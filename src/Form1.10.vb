@@ -199,7 +199,7 @@ Partial Public Class Form1
                 bytesread = RS232.Read(Receivedata, TotalRecv, 30)
                 TotalRecv = TotalRecv + bytesread
                 If bytesread > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
@@ -287,7 +287,7 @@ Partial Public Class Form1
                 bytesread = RS232.Read(Receivedata, TotalRecv, 30)
                 TotalRecv = TotalRecv + bytesread
                 If bytesread > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
@@ -372,7 +372,7 @@ Partial Public Class Form1
                 bytesread = RS232.Read(Receivedata, TotalRecv, 30)
                 TotalRecv = TotalRecv + bytesread
                 If bytesread > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
@@ -458,7 +458,7 @@ Partial Public Class Form1
                 bytesread = RS232.Read(Receivedata, TotalRecv, 30)
                 TotalRecv = TotalRecv + bytesread
                 If bytesread > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)

@@ -76,9 +76,8 @@ Partial Public Class Form1
                 If bytesRead > 0 Then
                     ' After each chunk the loop waits for a quiet gap and stops if nothing more
                     ' has arrived. At 2400 baud with 8N1 one byte takes about 4.2 ms, so 100 ms is
-                    ' roughly 24 byte times. The choice follows ComboBox113's text, not the
-                    ' BaudRate set above.
-                    If ComboBox113.Text <= 2400 Then
+                    ' roughly 24 byte times. The choice follows the BaudRate set above.
+                    If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
@@ -193,7 +192,7 @@ Partial Public Class Form1
                 bytesRead = RS232.Read(receivedData, iReadIndex, 30)
                 iReadIndex = iReadIndex + bytesRead
                 If bytesRead > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
@@ -300,7 +299,7 @@ Partial Public Class Form1
                 bytesRead = RS232.Read(receivedData, iReadIndex, 30)
                 iReadIndex = iReadIndex + bytesRead
                 If bytesRead > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
@@ -405,7 +404,7 @@ Partial Public Class Form1
                 bytesRead = RS232.Read(receivedData, iReadIndex, 30)
                 iReadIndex = iReadIndex + bytesRead
                 If bytesRead > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
@@ -509,7 +508,7 @@ Partial Public Class Form1
                 bytesRead = RS232.Read(receivedData, iReadIndex, 30)
                 iReadIndex = iReadIndex + bytesRead
                 If bytesRead > 0 Then
-                    If ComboBox113.Text <= 2400 Then
+                    If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)

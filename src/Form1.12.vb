@@ -63,10 +63,9 @@ Partial Public Class Form1
                     reads = reads + readsz
                     If readsz > 0 Then
                         ' The delay lets the rest of a frame arrive before BytesToRead is checked.
-                        ' The string is compared to 2400 as a number, and the choice follows
-                        ' ComboBox113, not the rate set on the port. The reply ends only when a
+                        ' The choice follows the rate set on the port. The reply ends only when a
                         ' pause finds nothing pending; otherwise the loop reads again.
-                        If ComboBox113.Text <= 2400 Then
+                        If RS232.BaudRate <= 2400 Then
                             Me.CRC.TimeDelay(100)
                         Else
                             Me.CRC.TimeDelay(50)
@@ -160,7 +159,7 @@ Partial Public Class Form1
                     readsz = RS232.Read(temp, reads, 30)
                     reads = reads + readsz
                     If readsz > 0 Then
-                        If ComboBox113.Text <= 2400 Then
+                        If RS232.BaudRate <= 2400 Then
                             Me.CRC.TimeDelay(100)
                         Else
                             Me.CRC.TimeDelay(50)
@@ -247,7 +246,7 @@ Partial Public Class Form1
                     readsz = RS232.Read(temp, reads, 30)
                     reads = reads + readsz
                     If readsz > 0 Then
-                        If ComboBox113.Text <= 2400 Then
+                        If RS232.BaudRate <= 2400 Then
                             Me.CRC.TimeDelay(100)
                         Else
                             Me.CRC.TimeDelay(50)
