@@ -36,7 +36,7 @@ Partial Public Class Form1
             Dim bytes As Integer
             Dim ReceivedIndex As Integer
             ' PortName cannot be changed while the port is open, so the port is closed before it
-            ' is set up again. This also releases a port left open by an earlier failed exchange.
+            ' is set up again.
             If RS232.IsOpen Then
                 RS232.Close()
             End If
@@ -249,11 +249,9 @@ Partial Public Class Form1
                 RadioButton6.Checked = False
                 RadioButton7.Checked = False
                 RadioButton8.Checked = False
-                ' The port is only closed here on success. After an exception it stays open until
-                ' the next click closes it at the top.
                 RS232.Close()
             Catch ex As TimeoutException
-
+                RS232.Close()
                 TextBox548.Text = ""
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "Read Timeout"
@@ -262,7 +260,7 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
 
             Catch ex As Exception
-
+                RS232.Close()
                 TextBox548.Text = ""
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "Other"
