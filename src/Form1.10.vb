@@ -36,7 +36,7 @@ Partial Public Class Form1
         ' The fixed tail fields are appended after the typed comma-separated values; each field
         ' must be a whole number 0-255 to fit a Byte.
         strArray = Split(TextBox550.Text + tail, ",")
-        If strArray.Length <= 1 Then
+        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -49,8 +49,8 @@ Partial Public Class Form1
         ' plus two trailing bytes.
         Dim Sendata(sendlen + 1) As Byte
         For temp = 0 To strArray.Length - 1
-            ' The implicit String-to-Byte conversion throws on text or values above 255; this is
-            ' outside the Try, so such input is not counted in other.
+            ' The implicit String-to-Byte conversion cannot throw here: the check above refuses text
+            ' or values above 255, and such input is not counted in other.
             Sendata(temp) = strArray(temp)
         Next
         Me.CRC.GetCRC(Sendata, sendlen)
@@ -168,7 +168,7 @@ Partial Public Class Form1
         ' This tail differs from the one AMR130RrateClose appends, so the probe sends a different
         ' frame.
         strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 Then
+        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -257,7 +257,7 @@ Partial Public Class Form1
         Dim Receivedata(512) As Byte
         Dim CRCCheck(2) As Byte
         strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 Then
+        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -342,7 +342,7 @@ Partial Public Class Form1
         Dim Receivedata(512) As Byte
         Dim CRCCheck(2) As Byte
         strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 Then
+        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -427,7 +427,7 @@ Partial Public Class Form1
         Dim Receivedata(512) As Byte
         Dim CRCCheck(2) As Byte
         strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 Then
+        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub

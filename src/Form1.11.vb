@@ -26,7 +26,7 @@ Partial Public Class Form1
         ' and yields six fields.
         MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 Then
+        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -40,7 +40,7 @@ Partial Public Class Form1
 
         For iSendSN = 0 To MSG.Length - 1
             ' Each field is converted from text to Byte, so it must be a whole number from 0 to
-            ' 255 or the conversion throws. This runs before the Try.
+            ' 255, which the check above makes sure of.
             sendArr(iSendSN) = MSG(iSendSN)
         Next
 
@@ -156,7 +156,7 @@ Partial Public Class Form1
 
         MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 Then
+        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -262,7 +262,7 @@ Partial Public Class Form1
 
         MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 Then
+        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -368,7 +368,7 @@ Partial Public Class Form1
 
         MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 Then
+        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -472,7 +472,7 @@ Partial Public Class Form1
 
         MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 Then
+        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub

@@ -16,7 +16,7 @@ Partial Public Class Form1
         ' {"1","3","0","0","0","2"} and m is 6. An empty box still yields six items, the first one
         ' "".
         Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -29,8 +29,8 @@ Partial Public Class Form1
             Dim i As Integer
             For i = 0 To str.Length - 1
                 ' Each field converts implicitly to Byte. Text that is empty, non-numeric or
-                ' outside 0–255 throws here. This is before the Try, so the catch blocks and
-                ' counters below never see it.
+                ' outside 0–255 is refused by the check above, so the catch blocks and counters
+                ' below never see it.
                 stance(i) = str(i)
             Next
             Me.CRC.GetCRC(stance, m)
@@ -127,7 +127,7 @@ Partial Public Class Form1
         Timer1.Stop()
         Dim arraycrc(2) As Byte
         Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -214,7 +214,7 @@ Partial Public Class Form1
         Timer1.Stop()
         Dim arraycrc(2) As Byte
         Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -303,12 +303,12 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub ReadPulseCount()
         Timer1.Stop()
-        ' This is raised before any conversion or send. A frame that fails the byte conversion
-        ' counts here but in no other counter.
+        ' This is raised before any conversion or send. A frame refused by the check below counts
+        ' here but in no other counter.
         count = count + 1
         Dim arraycrc(2) As Byte
         Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -421,7 +421,7 @@ Partial Public Class Form1
         ' These fixed fields replace ",3,0,0,0,2". The address byte still comes first, from
         ' TextBox550.
         Dim str As String() = Split(TextBox550.Text + ",3,0,210,0,1", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else

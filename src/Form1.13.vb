@@ -16,10 +16,9 @@ Partial Public Class Form1
         Dim ccrc(2) As Byte
         Dim strs() As String
         ' Every entry must be a whole number 0-255. An empty entry, such as one left by an empty
-        ' TextBox550 or a doubled comma, throws at the conversion below. That conversion runs
-        ' before the Try, so the exception reaches the caller.
+        ' TextBox550 or a doubled comma, is refused by the check below before any conversion.
         strs = Split(Me.TextBox550.Text + ",3,0,215,0,2", ",")
-        If strs.Length <= 1 Then
+        If strs.Length <= 1 OrElse Not RightMsg(strs) Then
             TextBox548.Text = ""
 
             TextBox548.Text = "Please Enter right msg"
@@ -170,7 +169,7 @@ Partial Public Class Form1
         Dim ccrc(2) As Byte
         Dim strs() As String
         strs = Split(Me.TextBox550.Text + ",3,0,52,0,1", ",")
-        If strs.Length <= 1 Then
+        If strs.Length <= 1 OrElse Not RightMsg(strs) Then
             TextBox548.Text = ""
 
             TextBox548.Text = "Please Enter right msg"
@@ -302,7 +301,7 @@ Partial Public Class Form1
         Dim ccrc(2) As Byte
         Dim strs() As String
         strs = Split(Me.TextBox550.Text + ",3,0,208,0,1", ",")
-        If strs.Length <= 1 Then
+        If strs.Length <= 1 OrElse Not RightMsg(strs) Then
             TextBox548.Text = ""
 
             TextBox548.Text = "Please Enter right msg"

@@ -18,6 +18,20 @@ Partial Public Class Form1
     ''' </summary>
     Private count As Long, counts As Long, lost As Long, other As Long, ercrc As Long
 
+    ''' <summary>
+    ''' Tells whether every field of a request converts to a Byte, a whole number from 0 to 255, as
+    ''' the requests convert them before they are sent. The checks show "Please Enter right msg"
+    ''' when one does not.
+    ''' </summary>
+    Private Function RightMsg(ByVal fields() As String) As Boolean
+        Try
+            Array.ConvertAll(fields, Function(field) CByte(field))
+            Return True
+        Catch ex As Exception
+            Return False
+        End Try
+    End Function
+
 #End Region
 
 #Region " Button400"
@@ -32,7 +46,7 @@ Partial Public Class Form1
         Dim crcx(2) As Byte
         Dim success As Boolean
         sp = Split(TextBox550.Text & "," & "5,0,59,255,0", ",")
-        If sp.Length <= 1 Then
+        If sp.Length <= 1 OrElse Not RightMsg(sp) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -45,9 +59,8 @@ Partial Public Class Form1
             Dim req(j + 1) As Byte
             For i = 0 To sp.Length - 1
                 ' Each field converts implicitly to Byte, so it must be a whole number from 0 to
-                ' 255. Empty or non-numeric text raises InvalidCastException and larger values
-                ' raise OverflowException. This runs before the Try, so those errors are not
-                ' handled by its Catch blocks.
+                ' 255. Empty or non-numeric text would raise InvalidCastException and larger values
+                ' OverflowException, so the check above refuses them.
                 req(i) = sp(i)
             Next
             ' j is the number of field bytes, not req.Length.
@@ -173,7 +186,7 @@ Partial Public Class Form1
         End If
         ' With neither radio button checked, FF is Nothing and joins as an empty field.
         sp = Split(TextBox550.Text & "," & "5,0,59," & FF & ",0", ",")
-        If sp.Length <= 1 Then
+        If sp.Length <= 1 OrElse Not RightMsg(sp) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -584,7 +597,7 @@ Partial Public Class Form1
         Timer1.Stop()
         ' count rises before the message is checked. So count minus (counts + ercrc + lost +
         ' other) is the number of calls that never reached an outcome inside the Try, such as a
-        ' field that failed to convert.
+        ' message that the check refused.
         count = count + 1
         Dim n As Integer
         Dim sp() As String
@@ -595,7 +608,7 @@ Partial Public Class Form1
         Dim success As Boolean
         ' The fixed fields 5,0,55,0,0 follow the address fields typed in TextBox550.
         sp = Split(TextBox550.Text & "," & "5,0,55,0,0", ",")
-        If sp.Length <= 1 Then
+        If sp.Length <= 1 OrElse Not RightMsg(sp) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else

@@ -26,7 +26,7 @@ Partial Public Class Form1
         ' The address from TextBox550 is the first field. Example: address 1 and index 2 give
         ' "1,16,0,55,0,1,2, 2,0", nine fields.
         com = Split(TextBox550.Text & ",16,0,55,0,1,2, " & txt & ",0", ",")
-        If com.Length <= 1 Then
+        If com.Length <= 1 OrElse Not RightMsg(com) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -154,7 +154,7 @@ Partial Public Class Form1
         rxdata = New Byte(2) {}
 
         com = Split(TextBox550.Text & ",5,0,55,255,0", ",")
-        If com.Length <= 1 Then
+        If com.Length <= 1 OrElse Not RightMsg(com) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -249,7 +249,7 @@ Partial Public Class Form1
         rxdata = New Byte(2) {}
 
         com = Split(TextBox550.Text & ",5,0,48,0,0", ",")
-        If com.Length <= 1 Then
+        If com.Length <= 1 OrElse Not RightMsg(com) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -352,7 +352,7 @@ Partial Public Class Form1
 
         rxdata = New Byte(2) {}
         com = Split(TextBox550.Text & ",16,0,48,0,1,2, " & TextBox2.Text & ",0", ",")
-        If com.Length <= 1 Then
+        If com.Length <= 1 OrElse Not RightMsg(com) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub

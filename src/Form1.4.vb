@@ -31,7 +31,7 @@ Partial Public Class Form1
         '4		0DH		发送命令帧		0xF2,0xF1,0x10,0x30,0x1A,0xF0,0x05,0x00,0x30,0xFF,0x00,0xXX,0xYY		结束		0xAA
 
         Dim bufferSendByte() As String = Split(TextBox550.Text & ",5,0,48,255,0", ",")
-        If bufferSendByte.Length <= 1 Then
+        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -49,8 +49,8 @@ Partial Public Class Form1
         For i As Integer = 0 To bufferSendByte.Length - 1
             ' Each field is converted from decimal text to a Byte, so the address must be
             ' comma-separated decimal values from 0 to 255. Anything else, including the empty
-            ' field left by a trailing comma, throws here. That is before the Try, so no failure
-            ' counter is bumped.
+            ' field left by a trailing comma, is refused by the check above, so no failure counter
+            ' is bumped.
             bufferSend(i) = bufferSendByte(i)
         Next
         '---------命令------------设备ID-序列号-标识符-信息长度-crc结束-------------------------------
@@ -189,7 +189,7 @@ Partial Public Class Form1
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
         Dim bufferSendByte() As String = Split(TextBox550.Text & ",5,0,57,0,0", ",")
-        If bufferSendByte.Length <= 1 Then
+        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -315,7 +315,7 @@ Partial Public Class Form1
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
         Dim bufferSendByte() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,0,0 ", ",")
-        If bufferSendByte.Length <= 1 Then
+        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -441,7 +441,7 @@ Partial Public Class Form1
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
         Dim bufferSendByte() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,1,0 ", ",")
-        If bufferSendByte.Length <= 1 Then
+        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -567,7 +567,7 @@ Partial Public Class Form1
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
         Dim bufferSendByte() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,2,0 ", ",")
-        If bufferSendByte.Length <= 1 Then
+        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub

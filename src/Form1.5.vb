@@ -35,7 +35,7 @@ Partial Public Class Form1
             myData = Split(TextBox550.Text + "," & "16,0,57,0,1,2,2,0 ", ",")
         End If
 
-        If myData.Length <= 1 Then
+        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -46,7 +46,7 @@ Partial Public Class Form1
             Dim myDataCrc8(DataSize + 1) As Byte
             Dim i As Integer
             ' Each field must convert to an integer from 0 to 255, or CByte throws. An empty
-            ' TextBox550 makes the first field empty. This runs before the Try, so such errors are
+            ' TextBox550 makes the first field empty. The check above refuses such input, so it is
             ' not counted as "Other".
             For i = 0 To myData.Length - 1
                 myDataCrc8(i) = CByte(myData(i))
@@ -189,7 +189,7 @@ Partial Public Class Form1
         myData = Split(TextBox550.Text + "," & "5,0,57,255,0", ",")
 
 
-        If myData.Length <= 1 Then
+        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -315,7 +315,7 @@ Partial Public Class Form1
         myData = Split(TextBox550.Text + "," & "5,0,10,172,0", ",")
 
 
-        If myData.Length <= 1 Then
+        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -448,7 +448,7 @@ Partial Public Class Form1
         myData = Split(TextBox550.Text + "," & "5,0,55,0,0", ",")
 
 
-        If myData.Length <= 1 Then
+        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
@@ -581,7 +581,7 @@ Partial Public Class Form1
         myData = Split(TextBox550.Text + "," & "16,0,55,0,1,2,0,0", ",")
 
 
-        If myData.Length <= 1 Then
+        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else

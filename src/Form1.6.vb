@@ -26,7 +26,7 @@ Partial Public Class Form1
         ' fields. Because the tail always holds commas, the split always has more than one
         ' element.
         str = Split(TextBox550.Text + ",16,0,55,0,1,2,0,0", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
 
@@ -42,8 +42,7 @@ Partial Public Class Form1
 
             For i = 0 To str.Length - 1
                 ' A field that does not convert to a Byte, such as an empty TextBox550 or a value
-                ' outside 0 to 255, throws here. This is before the Try, so no outcome counter
-                ' changes.
+                ' outside 0 to 255, is refused by the check above, so no outcome counter changes.
                 Msg(i) = str(i)
             Next
 
@@ -174,7 +173,7 @@ Partial Public Class Form1
         strl = ComboBox4.SelectedIndex
 
         str = Split(TextBox550.Text + ",16,0,55,0,1,2,0,0", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
 
@@ -296,7 +295,7 @@ Partial Public Class Form1
 
         ' For example, "1" gives "1,5,0,55,255,0", which is 6 fields and an 8-byte message.
         str = Split(TextBox550.Text + ",5,0,55,255,0", ",")
-        If str.Length <= 1 Then
+        If str.Length <= 1 OrElse Not RightMsg(str) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
 

@@ -105,7 +105,7 @@ Partial Public Class Form1
 
 
             ' Must be an integer from 0 to 65535. It is split into a high byte and a low byte, so
-            ' 1000 gives 3 and 232. Larger values make the byte conversion below throw.
+            ' 1000 gives 3 and 232. Larger values fail the check below.
             Dim add As Integer = TextBox547.Text
 
             Dim Data_pat0 As String
@@ -114,8 +114,7 @@ Partial Public Class Form1
 
             Dim ADDre2 As String = add Mod 256
 
-            ' Values above 255 are clamped to 255. The text must still be numeric and not
-            ' negative, or the comparison or the byte conversion throws.
+            ' Values above 255 are clamped to 255. A negative value fails the check below.
             If TextBox545.Text > 255 Then
                 Data_pat0 = 255
             Else
@@ -140,7 +139,7 @@ Partial Public Class Form1
             Dim w1 As String = "192,0,9," & ADDre1 & "," & ADDre2 & "," & Data_pat0 & "," & Data_patb & "," & ADDre & "," & sectorSel & "," & kSel & ",0,0"
             Dim Write_CMD() As String = Split(w1, ",", -1)
 
-            If Write_CMD.Length <= 1 Then
+            If Write_CMD.Length <= 1 OrElse Not RightMsg(Write_CMD) Then
                 TextBox548.Text = ""
                 TextBox548.Text = "Please Enter right msg"
                 Exit Sub
@@ -151,8 +150,8 @@ Partial Public Class Form1
 
             Dim data_length As Integer = Write_CMD.Length
             Dim Write_CMD_byte(data_length - 1) As Byte
-            ' Each decimal string is converted to a Byte. A value outside 0 to 255 or non-numeric
-            ' text throws here, before the port is touched.
+            ' Each decimal string is converted to a Byte; the check above has refused any value
+            ' outside 0 to 255 or non-numeric text.
             For i = 0 To Write_CMD.Length - 1
                 Write_CMD_byte(i) = Write_CMD(i)
             Next
@@ -354,7 +353,7 @@ Partial Public Class Form1
             Dim w1 As String = "192,0,9," & ADDre1 & "," & ADDre2 & "," & Data_pat0 & "," & Data_patb & "," & ADDre & "," & sectorSel & "," & kSel & ",0,0"
             Dim Write_CMD() As String = Split(w1, ",", -1)
 
-            If Write_CMD.Length <= 1 Then
+            If Write_CMD.Length <= 1 OrElse Not RightMsg(Write_CMD) Then
                 TextBox548.Text = ""
                 TextBox548.Text = "Please Enter right msg"
                 Exit Sub
@@ -549,7 +548,7 @@ Partial Public Class Form1
             Dim w1 As String = "192,0,9," & ADDre1 & "," & ADDre2 & "," & Data_pat0 & "," & Data_patb & "," & ADDre & "," & sectorSel & "," & kSel & ",0,0"
             Dim Write_CMD() As String = Split(w1, ",", -1)
 
-            If Write_CMD.Length <= 1 Then
+            If Write_CMD.Length <= 1 OrElse Not RightMsg(Write_CMD) Then
                 TextBox548.Text = ""
                 TextBox548.Text = "Please Enter right msg"
                 Exit Sub

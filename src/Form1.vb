@@ -111,7 +111,7 @@ Partial Public Class Form1
         ' 16-bit word first, each word high byte first, so 305419896 is sent as 86,120,18,52.
         Dim DeliverC As String() = Split(TextBox550.Text & ",16,0,0,0,2,4," & BB3 & "," & BB4 & "," & BB1 & "," & BB2 & "", ",")
 
-        If DeliverC.Length <= 3 Then
+        If DeliverC.Length <= 3 OrElse Not RightMsg(DeliverC) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -213,7 +213,7 @@ Partial Public Class Form1
         ' The frame is the address fields, then 5,0,59, the selected value, and 0.
         Dim DeliverC As String() = Split(TextBox550.Text & ",5,0,59," & BB & ",0", ",")
 
-        If DeliverC.Length <= 1 Then
+        If DeliverC.Length <= 1 OrElse Not RightMsg(DeliverC) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
