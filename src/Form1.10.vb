@@ -10,12 +10,15 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Writes the Pulse Rate in ComboBox3 as 16 bits, high byte first, the way ReadRate reads it
-    ''' back. Both timers are stopped for the call, as in AMR130WrAdd.
+    ''' back. Both timers are stopped for the call, as in AMR130WrAdd. A rate that is not a number
+    ''' or does not fit 16 bits is refused, and Timer2 then stays stopped, ending the steps.
     ''' </summary>
     Private Sub AMR130RrateWrite()
         Timer2.Stop()
-        AMR130Rrate(",16,0,56,0,1,2," & (ComboBox3.Text \ 256) & "," & (ComboBox3.Text Mod 256))
-        Timer2.Start()
+        Dim rate As String = ComboBox3.Text
+        If IsNumeric(rate) Then rate = (rate \ 256) & "," & (rate Mod 256)
+        AMR130Rrate(",16,0,56,0,1,2," & rate)
+        If RightMsg(Split(rate, ",")) Then Timer2.Start()
     End Sub
 
     Private Sub AMR130RrateClose()

@@ -12,6 +12,12 @@ Partial Public Class Form1
     ''' happens.
     ''' </summary>
     Private Sub Button398_Click(sender As Object, e As EventArgs) Handles Button398.Click
+        ' ID NO. and the data value are converted to numbers below, so text that is not a number
+        ' is refused first.
+        If Not (IsNumeric(TextBox547.Text) AndAlso IsNumeric(TextBox545.Text)) Then
+            TextBox548.Text = "Please Enter right msg"
+            Exit Sub
+        End If
 
         If RadioButton6.Checked = True Then
             Timer1.Stop()

@@ -21,6 +21,10 @@ Public Class MeterTests
                     Assert.True(Checked(form, "RadioButton2"))
                     Assert.True(Checked(form, "RadioButton4"))
                     Assert.Equal("12345", Text(form, "TextBox551"))
+
+                    Find(Of TextBox)(form, "TextBox550").Text = ""
+                    Click(form, "Button402")
+                    Assert.Equal("Please Enter right msg", Text(form, "TextBox548"))
                 End Sub)
     End Sub
 
@@ -43,6 +47,14 @@ Public Class MeterTests
                     Assert.Equal("20000", Text(form, "ComboBox3"))
                     Assert.True(Checked(form, "RadioButton1"))
                     Assert.True(Checked(form, "RadioButton5"))
+
+                    Find(Of TextBox)(form, "TextBox2").Text = "256"
+                    Click(form, "Button4")
+                    Assert.Equal("Please Enter right msg", Text(form, "TextBox548"))
+                    Find(Of TextBox)(form, "TextBox2").Text = "5"
+                    Find(Of ComboBox)(form, "ComboBox3").Text = ""
+                    Click(form, "Button4")
+                    Assert.Equal("Please Enter right msg", Text(form, "TextBox548"))
                 End Sub)
     End Sub
 
@@ -68,6 +80,11 @@ Public Class MeterTests
     <Fact>
     Public Sub ConnectReadsTheRFModule()
         OnMeter(Sub(form)
+                    Find(Of TextBox)(form, "TextBox550").Text = ""
+                    Click(form, "Button400")
+                    Assert.Equal("Please Enter right msg", Text(form, "TextBox548"))
+                    Assert.False(Find(Of Button)(form, "Button398").Enabled)
+                    Find(Of TextBox)(form, "TextBox550").Text = "255"
                     Connect(form)
                     Assert.Equal("1", Text(form, "TextBox547"))
                     Assert.Equal(2, Index(form, "ComboBox121"))
@@ -92,6 +109,14 @@ Public Class MeterTests
                     Assert.StartsWith("70 ", Text(form, "ComboBox5"))
                     Assert.Equal(4, Index(form, "ComboBox121"))
                     Assert.Equal(2, Index(form, "ComboBox116"))
+
+                    Find(Of RadioButton)(form, "RadioButton6").Checked = True
+                    For Each id In {"70000", ""}
+                        Find(Of TextBox)(form, "TextBox547").Text = id
+                        Find(Of TextBox)(form, "TextBox548").Text = ""
+                        Click(form, "Button398")
+                        Assert.Equal("Please Enter right msg", Text(form, "TextBox548"))
+                    Next
                 End Sub)
     End Sub
 
