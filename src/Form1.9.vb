@@ -8,8 +8,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Builds one 12-byte write command from the option lists and text boxes, sends it on RS232 and
     ''' shows the reply bytes in decimal. All three radio-button branches send the same bytes and
-    ''' differ only in the status text shown on success. If no radio button is checked, nothing
-    ''' happens.
+    ''' differ only in the status text shown on success. If no radio button is checked, nothing is
+    ''' sent.
     ''' </summary>
     Private Sub Button398_Click(sender As Object, e As EventArgs) Handles Button398.Click
         ' ID NO. and the data value are converted to numbers below, so text that is not a number
