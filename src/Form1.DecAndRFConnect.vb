@@ -576,8 +576,6 @@ Partial Public Class Form1
         Dim BoolRes As Boolean
         Dim DT As Int32
         Dim myData() As String
-        Dim baudindex As String
-        baudindex = ComboBox4.SelectedIndex
         myData = Split(TextBox550.Text + "," & "16,0,55,0,1,2,0,0", ",")
 
 

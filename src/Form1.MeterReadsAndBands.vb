@@ -364,8 +364,6 @@ Partial Public Class Form1
 
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
                 counts += 1
-                Dim bbb As String
-                bbb = Convert.ToString(b(4), 2).PadLeft(8, "0"c)
 
                 ' Byte 3 is the high byte. For example, bytes 37 and 128 give 37 * 256 + 128 =
                 ' 9600; the largest possible value is 65535.

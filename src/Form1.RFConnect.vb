@@ -19,8 +19,6 @@ Partial Public Class Form1
         Dim Res(512) As Byte
         ReDim CRC16(2)
 
-        Dim strl As String
-        strl = ComboBox4.SelectedIndex
 
         ' The typed fields come first. For example, "1" gives "1,16,0,55,0,1,2,0,0", which is 9
         ' fields. Because the tail always holds commas, the split always has more than one
@@ -169,8 +167,6 @@ Partial Public Class Form1
         Dim Res(512) As Byte
         ReDim CRC16(2)
 
-        Dim strl As String
-        strl = ComboBox4.SelectedIndex
 
         str = Split(TextBox550.Text + ",16,0,55,0,1,2,0,0", ",")
         If str.Length <= 1 OrElse Not RightMsg(str) Then

@@ -22,9 +22,7 @@ Partial Public Class Form1
         If RadioButton6.Checked = True Then
             Timer1.Stop()
             Dim RCmd(512) As Byte
-            Dim WCmd(2) As Byte
             Dim A As Integer
-            Dim BL_EEPROM As Integer
             Dim hex_u As Boolean
 
             Dim re_1_1 As Integer
@@ -40,9 +38,7 @@ Partial Public Class Form1
             Dim re_2_4 As Integer
             Dim re_2_5 As Integer
             Dim re_2_6 As Integer
-            Dim re_2_7 As Integer
 
-            Dim re_1_add As String
 
 
             ' Each list maps its SelectedIndex to a field value already shifted to its bit
@@ -252,9 +248,7 @@ Partial Public Class Form1
             ' layout must be made in all three branches.
             Timer1.Stop()
             Dim RCmd(512) As Byte
-            Dim WCmd(2) As Byte
             Dim A As Integer
-            Dim BL_EEPROM As Integer
             Dim hex_u As Boolean
 
             Dim re_1_1 As Integer
@@ -270,9 +264,7 @@ Partial Public Class Form1
             Dim re_2_4 As Integer
             Dim re_2_5 As Integer
             Dim re_2_6 As Integer
-            Dim re_2_7 As Integer
 
-            Dim re_1_add As String
 
 
             If ComboBox122.SelectedIndex = 0 Then re_1_1 = &H0
@@ -447,9 +439,7 @@ Partial Public Class Form1
             ' "Communication!".
             Timer1.Stop()
             Dim RCmd(512) As Byte
-            Dim WCmd(2) As Byte
             Dim A As Integer
-            Dim BL_EEPROM As Integer
             Dim hex_u As Boolean
 
             Dim re_1_1 As Integer
@@ -465,9 +455,7 @@ Partial Public Class Form1
             Dim re_2_4 As Integer
             Dim re_2_5 As Integer
             Dim re_2_6 As Integer
-            Dim re_2_7 As Integer
 
-            Dim re_1_add As String
 
 
             If ComboBox122.SelectedIndex = 0 Then re_1_1 = &H0

@@ -15,7 +15,6 @@ Partial Public Class Form1
             Timer1.Stop()
 
 
-            Dim bytSend(2) As Byte
             Dim bytRead(512) As Byte  'define the reading frame
             Dim CRC3 As Boolean
             Dim Temp1 As String
