@@ -1,8 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    '**********************************class**************************************************
-    '***********************************variable***********************************************
 
     ''' <summary>
     ''' Sends the baud-rate change frame. The code taken from the ComboBox4 index goes in the eighth

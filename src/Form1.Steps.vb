@@ -34,7 +34,7 @@ Partial Public Class Form1
 
 #End Region
 
-#Region " Button400"
+#Region " Button404"
 
     Private Sub Button404_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button404.Click
         Timer1.Stop()
@@ -273,7 +273,7 @@ Partial Public Class Form1
 
 #End Region
 
-#Region " Button401 "
+#Region " Steps"
 
 
 
