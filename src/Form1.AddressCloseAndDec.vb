@@ -19,19 +19,19 @@ Partial Public Class Form1
         ' adds one to exactly one of counts, ercrc, lost or other.
         Timer1.Stop()
         count = count + 1
-        Dim readBufferTemp(512) As Byte
-        Dim bufferRead(2) As Byte
-        Dim numBytesRead, bufferSendstr, bufferCRClength As Integer
-        Dim bufferSend As Byte()
-        Dim bufferCRC As Boolean
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim bytesRead, fieldCount, received As Integer
+        Dim request As Byte()
+        Dim crcOK As Boolean
 
         '----------------------------------Check-------------------------------------------
 
 
         '4		0DH		发送命令帧		0xF2,0xF1,0x10,0x30,0x1A,0xF0,0x05,0x00,0x30,0xFF,0x00,0xXX,0xYY		结束		0xAA
 
-        Dim bufferSendByte() As String = Split(TextBox550.Text & ",5,0,48,255,0", ",")
-        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
+        Dim fields() As String = Split(TextBox550.Text & ",5,0,48,255,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -41,22 +41,22 @@ Partial Public Class Form1
         ' the exchange below.
         Timer1.Start()
         '**************************** Send Data **********************************
-        bufferSendstr = bufferSendByte.Length
+        fieldCount = fields.Length
         ' The bound is an upper index, not a length. With N fields the array holds N + 2 bytes and
         ' Write sends all of them, while GetCRC is given only N. Example: an address of "1,2,3,4"
         ' plus the five fixed fields gives 9 fields and an 11-byte frame.
-        bufferSend = New Byte(bufferSendstr + 1) {} '电表表号不包括CRC校验
-        For i As Integer = 0 To bufferSendByte.Length - 1
+        request = New Byte(fieldCount + 1) {} '电表表号不包括CRC校验
+        For i As Integer = 0 To fields.Length - 1
             ' Each field is converted from decimal text to a Byte, so the address must be
             ' comma-separated decimal values from 0 to 255. Anything else, including the empty
             ' field left by a trailing comma, is refused by the check above, so no failure counter
             ' is bumped.
-            bufferSend(i) = bufferSendByte(i)
+            request(i) = fields(i)
         Next
         '---------命令------------设备ID-序列号-标识符-信息长度-crc结束-------------------------------
         '5,0	,5	,0,48	255	,0					
         '--------0路信号量------码流-功率因数------------CRC校验------------------------------------------------------
-        CRC.GetCRC(bufferSend, bufferSendstr)
+        CRC.GetCRC(request, fieldCount)
 
         ' PortName cannot be changed on an open port, so the port is closed before it is
         ' reconfigured. Settings are read again from the combo boxes on every send.
@@ -76,17 +76,17 @@ Partial Public Class Form1
             ' ReadTimeout is in milliseconds and bounds the wait for the first reply byte.
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(bufferSend, 0, bufferSend.Length)
-            numBytesRead = 0
-            bufferCRClength = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             While (True)
                 ' Read blocks until at least one byte arrives or ReadTimeout passes, and stores at
                 ' most 30 bytes at the running offset. Offset plus 30 must stay within the
                 ' 513-byte buffer. Once more than 483 bytes have been collected, Read throws
                 ' ArgumentException and the call is counted as Other.
-                numBytesRead = RS232.Read(readBufferTemp, bufferCRClength, 30)
-                bufferCRClength = bufferCRClength + numBytesRead
-                If numBytesRead > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     ' The baud box text is converted to a number for this comparison, and text
                     ' that is not numeric lands in the general catch. Slower links get the longer
                     ' pause: at 2400 baud with 8N1 framing, one byte takes about 4.2 ms on the
@@ -99,29 +99,29 @@ Partial Public Class Form1
                     ' The reply counts as complete when nothing more is buffered after the pause.
                     ' Bytes still queued send the loop back to Read, which then returns without
                     ' waiting.
-                    numBytesRead = RS232.BytesToRead
-                    If numBytesRead = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit While
                     End If
                 End If
             End While
 
-            ' readBufferTemp is a fresh local array, so anything past the received length is zero.
+            ' reply is a fresh local array, so anything past the received length is zero.
             ' CheckCRC's first two output bytes are shown in parentheses after the reply in both
             ' branches.
-            bufferCRC = CRC.CheckCRC(readBufferTemp, bufferCRClength, bufferRead)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
             TextBox548.Text = ""
 
-            If bufferCRC = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
 
                 counts = counts + 1
@@ -131,10 +131,10 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             ' The port is opened for each command and closed after the reply, so it is free
@@ -177,19 +177,19 @@ Partial Public Class Form1
         ' here too.
         Timer1.Stop()
         count = count + 1
-        Dim readBufferTemp(512) As Byte
-        Dim bufferRead(2) As Byte
-        Dim numBytesRead, bufferSendstr, bufferCRClength As Integer
-        Dim bufferSend As Byte()
-        Dim bufferCRC As Boolean
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim bytesRead, fieldCount, received As Integer
+        Dim request As Byte()
+        Dim crcOK As Boolean
 
         '----------------------------------Check-------------------------------------------
 
 
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
-        Dim bufferSendByte() As String = Split(TextBox550.Text & ",5,0,57,0,0", ",")
-        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
+        Dim fields() As String = Split(TextBox550.Text & ",5,0,57,0,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -197,17 +197,17 @@ Partial Public Class Form1
 
         Timer1.Start()
         '**************************** Send Data **********************************
-        bufferSendstr = bufferSendByte.Length
+        fieldCount = fields.Length
         ' Five appended fields, as in AMR130RAddClose, so a four-field address again gives a
         ' 9-field, 11-byte frame.
-        bufferSend = New Byte(bufferSendstr + 1) {} '电表表号不包括CRC校验
-        For i As Integer = 0 To bufferSendByte.Length - 1
-            bufferSend(i) = bufferSendByte(i)
+        request = New Byte(fieldCount + 1) {} '电表表号不包括CRC校验
+        For i As Integer = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
         '---------命令------------设备ID-序列号-标识符-信息长度-crc结束-------------------------------
         '5,0	,5	,0,57	0	,0					
         '--------0路信号量------码流-功率因数------------CRC校验------------------------------------------------------
-        CRC.GetCRC(bufferSend, bufferSendstr)
+        CRC.GetCRC(request, fieldCount)
 
         If RS232.IsOpen Then
             RS232.Close()
@@ -221,38 +221,38 @@ Partial Public Class Form1
             RS232.StopBits = StopBits.One
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(bufferSend, 0, bufferSend.Length)
-            numBytesRead = 0
-            bufferCRClength = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             While (True)
-                numBytesRead = RS232.Read(readBufferTemp, bufferCRClength, 30)
-                bufferCRClength = bufferCRClength + numBytesRead
-                If numBytesRead > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If ComboBox113.Text <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
                     End If
-                    numBytesRead = RS232.BytesToRead
-                    If numBytesRead = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit While
                     End If
                 End If
             End While
 
-            bufferCRC = CRC.CheckCRC(readBufferTemp, bufferCRClength, bufferRead)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
             TextBox548.Text = ""
 
-            If bufferCRC = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
 
                 counts = counts + 1
@@ -262,10 +262,10 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             RS232.Close()
@@ -303,19 +303,19 @@ Partial Public Class Form1
         ' after it differ only in the seventh appended field: 0, 1 or 2.
         Timer1.Stop()
         count = count + 1
-        Dim readBufferTemp(512) As Byte
-        Dim bufferRead(2) As Byte
-        Dim numBytesRead, bufferSendstr, bufferCRClength As Integer
-        Dim bufferSend As Byte()
-        Dim bufferCRC As Boolean
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim bytesRead, fieldCount, received As Integer
+        Dim request As Byte()
+        Dim crcOK As Boolean
 
         '----------------------------------Check-------------------------------------------
 
 
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
-        Dim bufferSendByte() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,0,0 ", ",")
-        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
+        Dim fields() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,0,0 ", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -323,17 +323,17 @@ Partial Public Class Form1
 
         Timer1.Start()
         '**************************** Send Data **********************************
-        bufferSendstr = bufferSendByte.Length
+        fieldCount = fields.Length
         ' A four-field address plus the eight appended fields gives 12 fields and a 14-byte frame.
-        bufferSend = New Byte(bufferSendstr + 1) {} '电表表号不包括CRC校验
-        For i As Integer = 0 To bufferSendByte.Length - 1
-            bufferSend(i) = bufferSendByte(i)
+        request = New Byte(fieldCount + 1) {} '电表表号不包括CRC校验
+        For i As Integer = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
         '---------命令------------设备ID-序列号-标识符-信息长度-crc结束-------------------------------
         '10,0	,5	,0,65	0	,7	00 00 39 00 01 	00 		0 0 					
         '--------命令长度---0路信号量------码流-变量种类--测量项数-变量标识---000000 + 00------------CRC校验------------------------------------------------------
 
-        CRC.GetCRC(bufferSend, bufferSendstr)
+        CRC.GetCRC(request, fieldCount)
 
         If RS232.IsOpen Then
             RS232.Close()
@@ -348,38 +348,38 @@ Partial Public Class Form1
             RS232.StopBits = StopBits.One
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(bufferSend, 0, bufferSend.Length)
-            numBytesRead = 0
-            bufferCRClength = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             While (True)
-                numBytesRead = RS232.Read(readBufferTemp, bufferCRClength, 30)
-                bufferCRClength = bufferCRClength + numBytesRead
-                If numBytesRead > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If ComboBox113.Text <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
                     End If
-                    numBytesRead = RS232.BytesToRead
-                    If numBytesRead = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit While
                     End If
                 End If
             End While
 
-            bufferCRC = CRC.CheckCRC(readBufferTemp, bufferCRClength, bufferRead)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
             TextBox548.Text = ""
 
-            If bufferCRC = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
                 counts = counts + 1
             Else
@@ -388,10 +388,10 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             RS232.Close()
@@ -429,19 +429,19 @@ Partial Public Class Form1
         ' Same as AMR130RDec0 except the seventh appended field is 1.
         Timer1.Stop()
         count = count + 1
-        Dim readBufferTemp(512) As Byte
-        Dim bufferRead(2) As Byte
-        Dim numBytesRead, bufferSendstr, bufferCRClength As Integer
-        Dim bufferSend As Byte()
-        Dim bufferCRC As Boolean
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim bytesRead, fieldCount, received As Integer
+        Dim request As Byte()
+        Dim crcOK As Boolean
 
         '----------------------------------Check-------------------------------------------
 
 
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
-        Dim bufferSendByte() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,1,0 ", ",")
-        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
+        Dim fields() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,1,0 ", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -449,16 +449,16 @@ Partial Public Class Form1
 
         Timer1.Start()
         '**************************** Send Data **********************************
-        bufferSendstr = bufferSendByte.Length
-        bufferSend = New Byte(bufferSendstr + 1) {} '电表表号不包括CRC校验
-        For i As Integer = 0 To bufferSendByte.Length - 1
-            bufferSend(i) = bufferSendByte(i)
+        fieldCount = fields.Length
+        request = New Byte(fieldCount + 1) {} '电表表号不包括CRC校验
+        For i As Integer = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
         '---------命令------------设备ID-序列号-标识符-信息长度-crc结束-------------------------------
         '10,0	,5	,0,65	0	,7	00 00 39 00 01 	01 		0 0 					
         '--------命令长度---0路信号量------码流-变量种类--测量项数-变量标识---000000 + 00------------CRC校验------------------------------------------------------
 
-        CRC.GetCRC(bufferSend, bufferSendstr)
+        CRC.GetCRC(request, fieldCount)
 
         If RS232.IsOpen Then
             RS232.Close()
@@ -473,38 +473,38 @@ Partial Public Class Form1
             RS232.StopBits = StopBits.One
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(bufferSend, 0, bufferSend.Length)
-            numBytesRead = 0
-            bufferCRClength = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             While (True)
-                numBytesRead = RS232.Read(readBufferTemp, bufferCRClength, 30)
-                bufferCRClength = bufferCRClength + numBytesRead
-                If numBytesRead > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If ComboBox113.Text <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
                     End If
-                    numBytesRead = RS232.BytesToRead
-                    If numBytesRead = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit While
                     End If
                 End If
             End While
 
-            bufferCRC = CRC.CheckCRC(readBufferTemp, bufferCRClength, bufferRead)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
             TextBox548.Text = ""
 
-            If bufferCRC = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
 
                 counts = counts + 1
@@ -514,10 +514,10 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             RS232.Close()
@@ -555,19 +555,19 @@ Partial Public Class Form1
         ' Same as AMR130RDec0 except the seventh appended field is 2.
         Timer1.Stop()
         count = count + 1
-        Dim readBufferTemp(512) As Byte
-        Dim bufferRead(2) As Byte
-        Dim numBytesRead, bufferSendstr, bufferCRClength As Integer
-        Dim bufferSend As Byte()
-        Dim bufferCRC As Boolean
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim bytesRead, fieldCount, received As Integer
+        Dim request As Byte()
+        Dim crcOK As Boolean
 
         '----------------------------------Check-------------------------------------------
 
 
         '6        0DH        发送命令帧     0XF2,0XF1,0X10 ,0X30 ,0X39 ,0XF0 ,0X05 ,0X00 ,0X39 ,0X00 ,00 ,0XXX,0XYY        读取功率因数        　   ---
 
-        Dim bufferSendByte() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,2,0 ", ",")
-        If bufferSendByte.Length <= 1 OrElse Not RightMsg(bufferSendByte) Then
+        Dim fields() As String = Split(TextBox550.Text & ",16,0,57,0,1,2,2,0 ", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -575,16 +575,16 @@ Partial Public Class Form1
 
         Timer1.Start()
         '**************************** Send Data **********************************
-        bufferSendstr = bufferSendByte.Length
-        bufferSend = New Byte(bufferSendstr + 1) {} '电表表号不包括CRC校验
-        For i As Integer = 0 To bufferSendByte.Length - 1
-            bufferSend(i) = bufferSendByte(i)
+        fieldCount = fields.Length
+        request = New Byte(fieldCount + 1) {} '电表表号不包括CRC校验
+        For i As Integer = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
         '---------命令------------设备ID-序列号-标识符-信息长度-crc结束-------------------------------
         '10,0	,5	,0,65	0	,7	00 00 39 00 01 	02 		0 0 					
         '--------命令长度---0路信号量------码流-变量种类--测量项数-变量标识---000000 + 00------------CRC校验------------------------------------------------------
 
-        CRC.GetCRC(bufferSend, bufferSendstr)
+        CRC.GetCRC(request, fieldCount)
 
         If RS232.IsOpen Then
             RS232.Close()
@@ -599,38 +599,38 @@ Partial Public Class Form1
             RS232.StopBits = StopBits.One
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(bufferSend, 0, bufferSend.Length)
-            numBytesRead = 0
-            bufferCRClength = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             While (True)
-                numBytesRead = RS232.Read(readBufferTemp, bufferCRClength, 30)
-                bufferCRClength = bufferCRClength + numBytesRead
-                If numBytesRead > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If ComboBox113.Text <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
                     End If
-                    numBytesRead = RS232.BytesToRead
-                    If numBytesRead = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit While
                     End If
                 End If
             End While
 
-            bufferCRC = CRC.CheckCRC(readBufferTemp, bufferCRClength, bufferRead)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
             TextBox548.Text = ""
 
-            If bufferCRC = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
 
                 counts = counts + 1
@@ -640,10 +640,10 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For i As Integer = 0 To bufferCRClength - 1
-                    TextBox548.Text = TextBox548.Text & readBufferTemp(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & bufferRead(0) & "),(" & bufferRead(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             RS232.Close()

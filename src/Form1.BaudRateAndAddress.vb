@@ -13,34 +13,34 @@ Partial Public Class Form1
         Timer1.Stop()
         Timer2.Stop()
         count = count + 1
-        Dim rxtmp, l, rxlen As Integer
-        Dim com() As String
-        Dim rxdata() As Byte
-        Dim rxbuf(512) As Byte
-        Dim len As Integer, ok As Boolean
-        rxdata = New Byte(2) {}
-        Dim txt As String
-        txt = ComboBox4.SelectedIndex
+        Dim received, i, bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
+        Dim reply(512) As Byte
+        Dim fieldCount As Integer, crcOK As Boolean
+        replyCRC = New Byte(2) {}
+        Dim baudIndex As String
+        baudIndex = ComboBox4.SelectedIndex
         ' The address from TextBox550 is the first field. Example: address 1 and index 2 give
         ' "1,16,0,55,0,1,2, 2,0", nine fields.
-        com = Split(TextBox550.Text & ",16,0,55,0,1,2, " & txt & ",0", ",")
-        If com.Length <= 1 OrElse Not RightMsg(com) Then
+        fields = Split(TextBox550.Text & ",16,0,55,0,1,2, " & baudIndex & ",0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
         Timer2.Start()
-        len = com.Length
+        fieldCount = fields.Length
 
-        ' Upper bound len + 1 makes len + 2 bytes, so two bytes follow the fields, and Write sends
+        ' Upper bound fieldCount + 1 makes fieldCount + 2 bytes, so two bytes follow the fields, and Write sends
         ' the whole array. Nine fields give an 11-byte frame.
-        Dim msg() As Byte = New Byte(len + 1) {}
-        For l = 0 To com.Length - 1
+        Dim request() As Byte = New Byte(fieldCount + 1) {}
+        For i = 0 To fields.Length - 1
             ' Each field must convert to a Byte, 0 to 255.
-            msg(l) = CType(com(l), Byte)
+            request(i) = CType(fields(i), Byte)
         Next
-        Me.CRC.GetCRC(msg, len)
+        Me.CRC.GetCRC(request, fieldCount)
         ' PortName cannot be changed on an open SerialPort, so the port is closed and reopened
         ' with the current settings on each command.
         If RS232.IsOpen Then
@@ -56,16 +56,16 @@ Partial Public Class Form1
             ' TimeoutException and the attempt counts as lost.
             RS232.ReadTimeout = CInt(ComboBox127.Text)
             RS232.Open()
-            RS232.Write(msg, 0, msg.Length)
-            rxlen = 0
-            rxtmp = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             Do
-                ' Appends up to 30 bytes at offset rxtmp into the 513-byte rxbuf. Once rxtmp
+                ' Appends up to 30 bytes at offset received into the 513-byte reply. Once received
                 ' passes 483 the offset plus count exceeds the buffer, Read throws
                 ' ArgumentException and the attempt counts as other.
-                rxlen = RS232.Read(rxbuf, rxtmp, 30)
-                rxtmp = rxtmp + rxlen
-                If rxlen > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     ' The reply is taken as complete when nothing more is buffered after a pause.
                     ' At 8N1 a byte takes 10 bits, so at 2400 baud 100 ms is about 24 byte times;
                     ' at 9600 baud 50 ms is about 48.
@@ -74,49 +74,49 @@ Partial Public Class Form1
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    rxlen = RS232.BytesToRead
-                    If rxlen = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            ' Only the rxtmp bytes received are checked; the raw bytes and rxdata(0), rxdata(1)
+            ' Only the received bytes are checked; the raw bytes and replyCRC(0), replyCRC(1)
             ' are shown either way.
-            ok = Me.CRC.CheckCRC(rxbuf, rxtmp, rxdata)
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If ok Then
+            If crcOK Then
                 Button409.BackColor = Color.Green
                 TextBox548.ForeColor = Color.Black
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
                 counts = counts + 1
             Else
                 Button409.BackColor = Color.Red
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             ' The baud selection moves to the index that was sent, so the next command uses the
             ' new rate. This relies on ComboBox4 and ComboBox113 listing rates in the same order.
             ' It runs even when the check failed, and indexes above 3 leave both lists as they
             ' are.
-            If txt = 0 Then
+            If baudIndex = 0 Then
                 ComboBox4.SelectedIndex = 0
                 ComboBox113.SelectedIndex = 0
-            ElseIf txt = 1 Then
+            ElseIf baudIndex = 1 Then
                 ComboBox4.SelectedIndex = 1
                 ComboBox113.SelectedIndex = 1
-            ElseIf txt = 2 Then
+            ElseIf baudIndex = 2 Then
                 ComboBox4.SelectedIndex = 2
                 ComboBox113.SelectedIndex = 2
-            ElseIf txt = 3 Then
+            ElseIf baudIndex = 3 Then
                 ComboBox4.SelectedIndex = 3
                 ComboBox113.SelectedIndex = 3
             End If
@@ -144,26 +144,26 @@ Partial Public Class Form1
     Private Sub AMR130RBRClose()
         Timer1.Stop()
         count = count + 1
-        Dim rxtmp, l, rxlen As Integer
-        Dim com() As String
-        Dim rxdata() As Byte
-        Dim rxbuf(512) As Byte
-        Dim len As Integer, ok As Boolean
-        rxdata = New Byte(2) {}
+        Dim received, i, bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
+        Dim reply(512) As Byte
+        Dim fieldCount As Integer, crcOK As Boolean
+        replyCRC = New Byte(2) {}
 
-        com = Split(TextBox550.Text & ",5,0,55,255,0", ",")
-        If com.Length <= 1 OrElse Not RightMsg(com) Then
+        fields = Split(TextBox550.Text & ",5,0,55,255,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        len = com.Length
-        Dim msg() As Byte = New Byte(len + 1) {}
-        For l = 0 To com.Length - 1
-            msg(l) = CType(com(l), Byte)
+        fieldCount = fields.Length
+        Dim request() As Byte = New Byte(fieldCount + 1) {}
+        For i = 0 To fields.Length - 1
+            request(i) = CType(fields(i), Byte)
         Next
-        Me.CRC.GetCRC(msg, len)
+        Me.CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen Then
             RS232.Close()
         End If
@@ -175,43 +175,43 @@ Partial Public Class Form1
             RS232.StopBits = IO.Ports.StopBits.One
             RS232.ReadTimeout = CInt(ComboBox127.Text)
             RS232.Open()
-            RS232.Write(msg, 0, msg.Length)
-            rxlen = 0
-            rxtmp = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             Do
-                rxlen = RS232.Read(rxbuf, rxtmp, 30)
-                rxtmp = rxtmp + rxlen
-                If rxlen > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If CDbl(ComboBox113.Text) <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    rxlen = RS232.BytesToRead
-                    If rxlen = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            ok = Me.CRC.CheckCRC(rxbuf, rxtmp, rxdata)
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If ok Then
+            If crcOK Then
                 Button409.BackColor = Color.Green
                 TextBox548.ForeColor = Color.Black
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
                 counts = counts + 1
             Else
                 Button409.BackColor = Color.Red
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             RS232.Close()
@@ -239,26 +239,26 @@ Partial Public Class Form1
     Private Sub AMR130RAddOpen()
         Timer1.Stop()
         count = count + 1
-        Dim rxtmp, l, rxlen As Integer
-        Dim com() As String
-        Dim rxdata() As Byte
-        Dim rxbuf(512) As Byte
-        Dim len As Integer, ok As Boolean
-        rxdata = New Byte(2) {}
+        Dim received, i, bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
+        Dim reply(512) As Byte
+        Dim fieldCount As Integer, crcOK As Boolean
+        replyCRC = New Byte(2) {}
 
-        com = Split(TextBox550.Text & ",5,0,48,0,0", ",")
-        If com.Length <= 1 OrElse Not RightMsg(com) Then
+        fields = Split(TextBox550.Text & ",5,0,48,0,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        len = com.Length
-        Dim msg() As Byte = New Byte(len + 1) {}
-        For l = 0 To com.Length - 1
-            msg(l) = CType(com(l), Byte)
+        fieldCount = fields.Length
+        Dim request() As Byte = New Byte(fieldCount + 1) {}
+        For i = 0 To fields.Length - 1
+            request(i) = CType(fields(i), Byte)
         Next
-        Me.CRC.GetCRC(msg, len)
+        Me.CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen Then
             RS232.Close()
         End If
@@ -270,35 +270,35 @@ Partial Public Class Form1
             RS232.StopBits = IO.Ports.StopBits.One
             RS232.ReadTimeout = CInt(ComboBox127.Text)
             RS232.Open()
-            RS232.Write(msg, 0, msg.Length)
-            rxlen = 0
-            rxtmp = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             Do
-                rxlen = RS232.Read(rxbuf, rxtmp, 30)
-                rxtmp = rxtmp + rxlen
-                If rxlen > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If CDbl(ComboBox113.Text) <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    rxlen = RS232.BytesToRead
-                    If rxlen = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            ok = Me.CRC.CheckCRC(rxbuf, rxtmp, rxdata)
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If ok Then
+            If crcOK Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
                 counts = counts + 1
             Else
@@ -307,10 +307,10 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             RS232.Close()
@@ -342,28 +342,28 @@ Partial Public Class Form1
         Timer1.Stop()
         Timer2.Stop()
         count = count + 1
-        Dim rxtmp, l, rxlen As Integer
-        Dim com() As String
-        Dim rxdata() As Byte
-        Dim rxbuf(512) As Byte
-        Dim len As Integer, ok As Boolean
+        Dim received, i, bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
+        Dim reply(512) As Byte
+        Dim fieldCount As Integer, crcOK As Boolean
 
-        rxdata = New Byte(2) {}
-        com = Split(TextBox550.Text & ",16,0,48,0,1,2, " & TextBox2.Text & ",0", ",")
-        If com.Length <= 1 OrElse Not RightMsg(com) Then
+        replyCRC = New Byte(2) {}
+        fields = Split(TextBox550.Text & ",16,0,48,0,1,2, " & TextBox2.Text & ",0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
         Timer2.Start()
-        len = com.Length
+        fieldCount = fields.Length
 
-        Dim msg() As Byte = New Byte(len + 1) {}
-        For l = 0 To com.Length - 1
-            msg(l) = CType(com(l), Byte)
+        Dim request() As Byte = New Byte(fieldCount + 1) {}
+        For i = 0 To fields.Length - 1
+            request(i) = CType(fields(i), Byte)
         Next
-        Me.CRC.GetCRC(msg, len)
+        Me.CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen Then
             RS232.Close()
         End If
@@ -375,35 +375,35 @@ Partial Public Class Form1
             RS232.StopBits = IO.Ports.StopBits.One
             RS232.ReadTimeout = CInt(ComboBox127.Text)
             RS232.Open()
-            RS232.Write(msg, 0, msg.Length)
-            rxlen = 0
-            rxtmp = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            received = 0
             Do
-                rxlen = RS232.Read(rxbuf, rxtmp, 30)
-                rxtmp = rxtmp + rxlen
-                If rxlen > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If CDbl(ComboBox113.Text) <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    rxlen = RS232.BytesToRead
-                    If rxlen = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            ok = Me.CRC.CheckCRC(rxbuf, rxtmp, rxdata)
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If ok Then
+            If crcOK Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
                 counts = counts + 1
                 ' Only after a reply passes the check does TextBox550 take the new address, so
@@ -416,10 +416,10 @@ Partial Public Class Form1
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For l = 0 To rxtmp - 1
-                    TextBox548.Text = TextBox548.Text & rxbuf(l) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & rxdata(0) & "),(" & rxdata(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc = ercrc + 1
             End If
             RS232.Close()

@@ -8,7 +8,7 @@ Partial Public Class Form1
     ''' <summary>
     ''' Sends the fields from TextBox550, then a fixed command whose second-to-last byte is 0, 1 or
     ''' 2 depending on the radio button, and shows the reply. One of RadioButton3 to RadioButton5
-    ''' must be checked, since myData is only assigned in those branches.
+    ''' must be checked, since fields is only assigned in those branches.
     ''' </summary>
     Private Sub AMR130RDec()
         ' Timer1 is stopped first and only restarted once the input is accepted, so a rejected
@@ -16,44 +16,44 @@ Partial Public Class Form1
         Timer1.Stop()
         count = count + 1
 
-        Dim DataSize As Int32
-        Dim readSize As Int32
+        Dim fieldCount As Int32
+        Dim bytesRead As Int32
 
-        Dim rBuffer(512) As Byte
+        Dim reply(512) As Byte
 
-        Dim RCRC(2) As Byte
+        Dim replyCRC(2) As Byte
 
-        Dim BoolRes As Boolean
-        Dim DT As Int32
-        Dim myData() As String
+        Dim crcOK As Boolean
+        Dim received As Int32
+        Dim fields() As String
         If RadioButton3.Checked = True Then
             ' With TextBox550 = "1" this splits into 9 fields: 1,16,0,57,0,1,2,0,0.
-            myData = Split(TextBox550.Text + "," & "16,0,57,0,1,2,0,0 ", ",")
+            fields = Split(TextBox550.Text + "," & "16,0,57,0,1,2,0,0 ", ",")
         ElseIf RadioButton4.Checked = True Then
-            myData = Split(TextBox550.Text + "," & "16,0,57,0,1,2,1,0 ", ",")
+            fields = Split(TextBox550.Text + "," & "16,0,57,0,1,2,1,0 ", ",")
         ElseIf RadioButton5.Checked = True Then
-            myData = Split(TextBox550.Text + "," & "16,0,57,0,1,2,2,0 ", ",")
+            fields = Split(TextBox550.Text + "," & "16,0,57,0,1,2,2,0 ", ",")
         End If
 
-        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            DataSize = myData.Length
-            ' The upper bound DataSize + 1 gives DataSize + 2 bytes, which are the message plus
+            fieldCount = fields.Length
+            ' The upper bound fieldCount + 1 gives fieldCount + 2 bytes, which are the message plus
             ' two slots after it. All of them are written to the port, so 9 fields send 11 bytes.
-            Dim myDataCrc8(DataSize + 1) As Byte
+            Dim request(fieldCount + 1) As Byte
             Dim i As Integer
             ' Each field must convert to an integer from 0 to 255, or CByte throws. An empty
             ' TextBox550 makes the first field empty. The check above refuses such input, so it is
             ' not counted as "Other".
-            For i = 0 To myData.Length - 1
-                myDataCrc8(i) = CByte(myData(i))
+            For i = 0 To fields.Length - 1
+                request(i) = CByte(fields(i))
 
             Next
             ' GetCRC is given the message length only, not the two spare slots.
-            CRC.GetCRC(myDataCrc8, DataSize)
+            CRC.GetCRC(request, fieldCount)
 
             ' PortName cannot be changed on an open SerialPort, so any open port is closed before
             ' reconfiguring.
@@ -73,20 +73,20 @@ Partial Public Class Form1
 
                 RS232.Open()
 
-                RS232.Write(myDataCrc8, 0, myDataCrc8.Length)
+                RS232.Write(request, 0, request.Length)
 
-                readSize = 0
-                DT = 0
+                bytesRead = 0
+                received = 0
 
                 Do
                     ' Read blocks until at least one byte arrives, or throws TimeoutException
-                    ' after ReadTimeout. Each call stores up to 30 bytes at offset DT. rBuffer
-                    ' holds 513 bytes, so once DT passes 483 the next Read throws
+                    ' after ReadTimeout. Each call stores up to 30 bytes at offset received. reply
+                    ' holds 513 bytes, so once received passes 483 the next Read throws
                     ' ArgumentException, which counts as "Other".
-                    readSize = RS232.Read(rBuffer, DT, 30)
-                    DT += readSize
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received += bytesRead
 
-                    If readSize > 0 Then
+                    If bytesRead > 0 Then
                         ' The reply is taken as complete when nothing more is waiting after a
                         ' pause that follows a chunk. The text is compared numerically. The pause
                         ' is longer at 2400 baud or below because each byte takes longer on the
@@ -98,32 +98,32 @@ Partial Public Class Form1
                             CRC.TimeDelay(50)
                         End If
 
-                        readSize = RS232.BytesToRead
+                        bytesRead = RS232.BytesToRead
 
-                        If readSize = 0 Then
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
 
                     End If
                 Loop
 
-                ' The checksum is checked over all DT received bytes. RCRC is shown after the
+                ' The checksum is checked over all received bytes. replyCRC is shown after the
                 ' bytes whichever way the check goes.
-                BoolRes = CRC.CheckCRC(rBuffer, DT, RCRC)
+                crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
                 TextBox548.Text = ""
 
-                If BoolRes = True Then
+                If crcOK = True Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
 
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     TextBox548.Text += "(Right CRC)"
                     counts = counts + 1
                 Else
@@ -132,11 +132,11 @@ Partial Public Class Form1
                     Label21.Text = "Device Communication failed!"
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text += "(ERROR CRC)"
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
                 End If
 
@@ -175,33 +175,33 @@ Partial Public Class Form1
         Timer1.Stop()
         count = count + 1
 
-        Dim DataSize As Int32
-        Dim readSize As Int32
+        Dim fieldCount As Int32
+        Dim bytesRead As Int32
 
-        Dim rBuffer(512) As Byte
+        Dim reply(512) As Byte
 
-        Dim RCRC(2) As Byte
+        Dim replyCRC(2) As Byte
 
-        Dim BoolRes As Boolean
-        Dim DT As Int32
-        Dim myData() As String
+        Dim crcOK As Boolean
+        Dim received As Int32
+        Dim fields() As String
         ' With TextBox550 = "1" this gives 6 fields, so 8 bytes are sent.
-        myData = Split(TextBox550.Text + "," & "5,0,57,255,0", ",")
+        fields = Split(TextBox550.Text + "," & "5,0,57,255,0", ",")
 
 
-        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            DataSize = myData.Length
-            Dim myDataCrc8(DataSize + 1) As Byte
+            fieldCount = fields.Length
+            Dim request(fieldCount + 1) As Byte
             Dim i As Integer
-            For i = 0 To myData.Length - 1
-                myDataCrc8(i) = CByte(myData(i))
+            For i = 0 To fields.Length - 1
+                request(i) = CByte(fields(i))
 
             Next
-            CRC.GetCRC(myDataCrc8, DataSize)
+            CRC.GetCRC(request, fieldCount)
 
             If RS232.IsOpen Then
                 RS232.Close()
@@ -217,57 +217,57 @@ Partial Public Class Form1
 
                 RS232.Open()
 
-                RS232.Write(myDataCrc8, 0, myDataCrc8.Length)
+                RS232.Write(request, 0, request.Length)
 
-                readSize = 0
-                DT = 0
+                bytesRead = 0
+                received = 0
 
                 Do
-                    readSize = RS232.Read(rBuffer, DT, 30)
-                    DT += readSize
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received += bytesRead
 
-                    If readSize > 0 Then
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             CRC.TimeDelay(100)
                         Else
                             CRC.TimeDelay(50)
                         End If
 
-                        readSize = RS232.BytesToRead
+                        bytesRead = RS232.BytesToRead
 
-                        If readSize = 0 Then
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
 
                     End If
                 Loop
 
-                BoolRes = CRC.CheckCRC(rBuffer, DT, RCRC)
+                crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
                 TextBox548.Text = ""
 
-                If BoolRes = True Then
+                If crcOK = True Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
 
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     TextBox548.Text += "(Right CRC)"
                     counts = counts + 1
                 Else
                     PictureBox1.BackColor = Color.Red
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text += "(ERROR CRC)"
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
                 End If
 
@@ -302,32 +302,32 @@ Partial Public Class Form1
 
         count = count + 1
 
-        Dim DataSize As Int32
-        Dim readSize As Int32
+        Dim fieldCount As Int32
+        Dim bytesRead As Int32
 
-        Dim rBuffer(512) As Byte
+        Dim reply(512) As Byte
 
-        Dim RCRC(2) As Byte
+        Dim replyCRC(2) As Byte
 
-        Dim BoolRes As Boolean
-        Dim DT As Int32
-        Dim myData() As String
-        myData = Split(TextBox550.Text + "," & "5,0,10,172,0", ",")
+        Dim crcOK As Boolean
+        Dim received As Int32
+        Dim fields() As String
+        fields = Split(TextBox550.Text + "," & "5,0,10,172,0", ",")
 
 
-        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            DataSize = myData.Length
-            Dim myDataCrc8(DataSize + 1) As Byte
+            fieldCount = fields.Length
+            Dim request(fieldCount + 1) As Byte
             Dim i As Integer
-            For i = 0 To myData.Length - 1
-                myDataCrc8(i) = CByte(myData(i))
+            For i = 0 To fields.Length - 1
+                request(i) = CByte(fields(i))
 
             Next
-            CRC.GetCRC(myDataCrc8, DataSize)
+            CRC.GetCRC(request, fieldCount)
 
             If RS232.IsOpen Then
                 RS232.Close()
@@ -344,44 +344,44 @@ Partial Public Class Form1
 
                 RS232.Open()
 
-                RS232.Write(myDataCrc8, 0, myDataCrc8.Length)
+                RS232.Write(request, 0, request.Length)
 
-                readSize = 0
-                DT = 0
+                bytesRead = 0
+                received = 0
 
                 Do
-                    readSize = RS232.Read(rBuffer, DT, 30)
-                    DT += readSize
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received += bytesRead
 
-                    If readSize > 0 Then
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             CRC.TimeDelay(100)
                         Else
                             CRC.TimeDelay(50)
                         End If
 
-                        readSize = RS232.BytesToRead
+                        bytesRead = RS232.BytesToRead
 
-                        If readSize = 0 Then
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
 
                     End If
                 Loop
 
-                BoolRes = CRC.CheckCRC(rBuffer, DT, RCRC)
+                crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
                 TextBox548.Text = ""
 
-                If BoolRes = True Then
+                If crcOK = True Then
                     PictureBox1.BackColor = Color.Green
                     TextBox548.ForeColor = Color.Black
 
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     TextBox548.Text += "(Right CRC)"
                     counts = counts + 1
                     ' Button397 to Button399 are enabled only after a reply with a good checksum.
@@ -393,11 +393,11 @@ Partial Public Class Form1
                     PictureBox1.BackColor = Color.Red
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text += "(ERROR CRC)"
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
 
                 End If
@@ -435,32 +435,32 @@ Partial Public Class Form1
         Timer1.Stop()
         count = count + 1
 
-        Dim DataSize As Int32
-        Dim readSize As Int32
+        Dim fieldCount As Int32
+        Dim bytesRead As Int32
 
-        Dim rBuffer(512) As Byte
+        Dim reply(512) As Byte
 
-        Dim RCRC(2) As Byte
+        Dim replyCRC(2) As Byte
 
-        Dim BoolRes As Boolean
-        Dim DT As Int32
-        Dim myData() As String
-        myData = Split(TextBox550.Text + "," & "5,0,55,0,0", ",")
+        Dim crcOK As Boolean
+        Dim received As Int32
+        Dim fields() As String
+        fields = Split(TextBox550.Text + "," & "5,0,55,0,0", ",")
 
 
-        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            DataSize = myData.Length
-            Dim myDataCrc8(DataSize + 1) As Byte
+            fieldCount = fields.Length
+            Dim request(fieldCount + 1) As Byte
             Dim i As Integer
-            For i = 0 To myData.Length - 1
-                myDataCrc8(i) = CByte(myData(i))
+            For i = 0 To fields.Length - 1
+                request(i) = CByte(fields(i))
 
             Next
-            CRC.GetCRC(myDataCrc8, DataSize)
+            CRC.GetCRC(request, fieldCount)
 
             If RS232.IsOpen Then
                 RS232.Close()
@@ -476,46 +476,46 @@ Partial Public Class Form1
 
                 RS232.Open()
 
-                RS232.Write(myDataCrc8, 0, myDataCrc8.Length)
+                RS232.Write(request, 0, request.Length)
 
-                readSize = 0
-                DT = 0
+                bytesRead = 0
+                received = 0
 
                 Do
-                    readSize = RS232.Read(rBuffer, DT, 30)
-                    DT += readSize
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received += bytesRead
 
-                    If readSize > 0 Then
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             CRC.TimeDelay(100)
                         Else
                             CRC.TimeDelay(50)
                         End If
 
-                        readSize = RS232.BytesToRead
+                        bytesRead = RS232.BytesToRead
 
-                        If readSize = 0 Then
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
 
                     End If
                 Loop
 
-                BoolRes = CRC.CheckCRC(rBuffer, DT, RCRC)
+                crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
                 TextBox548.Text = ""
 
-                If BoolRes = True Then
+                If crcOK = True Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
 
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     TextBox548.Text += "(Right CRC)"
                     counts = counts + 1
                 Else
@@ -524,11 +524,11 @@ Partial Public Class Form1
                     Label21.Text = "Device Communication failed!"
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text += "(ERROR CRC)"
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
                 End If
 
@@ -566,33 +566,33 @@ Partial Public Class Form1
         Timer2.Stop()
         count = count + 1
 
-        Dim DataSize As Int32
-        Dim readSize As Int32
+        Dim fieldCount As Int32
+        Dim bytesRead As Int32
 
-        Dim rBuffer(512) As Byte
+        Dim reply(512) As Byte
 
-        Dim RCRC(2) As Byte
+        Dim replyCRC(2) As Byte
 
-        Dim BoolRes As Boolean
-        Dim DT As Int32
-        Dim myData() As String
-        myData = Split(TextBox550.Text + "," & "16,0,55,0,1,2,0,0", ",")
+        Dim crcOK As Boolean
+        Dim received As Int32
+        Dim fields() As String
+        fields = Split(TextBox550.Text + "," & "16,0,55,0,1,2,0,0", ",")
 
 
-        If myData.Length <= 1 OrElse Not RightMsg(myData) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
             Timer2.Start()
-            DataSize = myData.Length
-            Dim myDataCrc8(DataSize + 1) As Byte
+            fieldCount = fields.Length
+            Dim request(fieldCount + 1) As Byte
             Dim i As Integer
-            For i = 0 To myData.Length - 1
-                myDataCrc8(i) = CByte(myData(i))
+            For i = 0 To fields.Length - 1
+                request(i) = CByte(fields(i))
 
             Next
-            CRC.GetCRC(myDataCrc8, DataSize)
+            CRC.GetCRC(request, fieldCount)
 
             If RS232.IsOpen Then
                 RS232.Close()
@@ -608,46 +608,46 @@ Partial Public Class Form1
 
                 RS232.Open()
 
-                RS232.Write(myDataCrc8, 0, myDataCrc8.Length)
+                RS232.Write(request, 0, request.Length)
 
-                readSize = 0
-                DT = 0
+                bytesRead = 0
+                received = 0
 
                 Do
-                    readSize = RS232.Read(rBuffer, DT, 30)
-                    DT += readSize
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received += bytesRead
 
-                    If readSize > 0 Then
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             CRC.TimeDelay(100)
                         Else
                             CRC.TimeDelay(50)
                         End If
 
-                        readSize = RS232.BytesToRead
+                        bytesRead = RS232.BytesToRead
 
-                        If readSize = 0 Then
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
 
                     End If
                 Loop
 
-                BoolRes = CRC.CheckCRC(rBuffer, DT, RCRC)
+                crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
                 TextBox548.Text = ""
 
-                If BoolRes = True Then
+                If crcOK = True Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
 
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     TextBox548.Text += "(Right CRC)"
                     counts = counts + 1
                 Else
@@ -656,11 +656,11 @@ Partial Public Class Form1
                     Label21.Text = "Device Communication failed!"
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text += "(ERROR CRC)"
-                    For i = 0 To DT - 1
+                    For i = 0 To received - 1
 
-                        TextBox548.Text += rBuffer(i) & ","
+                        TextBox548.Text += reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & RCRC(0) & ")," & "(" & RCRC(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
 
                 End If

@@ -38,33 +38,33 @@ Partial Public Class Form1
 
     Private Sub Button404_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button404.Click
         Timer1.Stop()
-        Dim n As Integer
-        Dim sp() As String
+        Dim bytesRead As Integer
+        Dim fields() As String
         Dim j As Integer
         Dim i As Integer
-        Dim data(512) As Byte
-        Dim crcx(2) As Byte
-        Dim success As Boolean
-        sp = Split(TextBox550.Text & "," & "5,0,59,255,0", ",")
-        If sp.Length <= 1 OrElse Not RightMsg(sp) Then
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim crcOK As Boolean
+        fields = Split(TextBox550.Text & "," & "5,0,59,255,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
 
-            j = sp.Length
+            j = fields.Length
             ' Upper bound j + 1 gives j + 2 bytes, one per field plus two trailing slots. With
-            ' address "1", sp holds 6 fields and req holds 8 bytes, with indices 6 and 7 after the
+            ' address "1", fields holds 6 fields and request holds 8 bytes, with indices 6 and 7 after the
             ' fields.
-            Dim req(j + 1) As Byte
-            For i = 0 To sp.Length - 1
+            Dim request(j + 1) As Byte
+            For i = 0 To fields.Length - 1
                 ' Each field converts implicitly to Byte, so it must be a whole number from 0 to
                 ' 255. Empty or non-numeric text would raise InvalidCastException and larger values
                 ' OverflowException, so the check above refuses them.
-                req(i) = sp(i)
+                request(i) = fields(i)
             Next
-            ' j is the number of field bytes, not req.Length.
-            CRC.GetCRC(req, j)
+            ' j is the number of field bytes, not request.Length.
+            CRC.GetCRC(request, j)
             ' PortName cannot be changed while the port is open, so an open port is closed before
             ' the settings below are reassigned.
             If (RS232.IsOpen = True) Then RS232.Close()
@@ -85,18 +85,18 @@ Partial Public Class Form1
 
                 RS232.Open()
                 ' The whole buffer is sent, including the two slots after the fields.
-                RS232.Write(req, 0, req.Length)
-                n = 0
+                RS232.Write(request, 0, request.Length)
+                bytesRead = 0
                 i = 0
                 Do
                     ' Read blocks until at least one byte arrives or ReadTimeout passes, then
                     ' throws TimeoutException, so a device that never answers lands in the timeout
-                    ' branch. Bytes append at offset i, and data holds 513 bytes. Once i passes
+                    ' branch. Bytes append at offset i, and reply holds 513 bytes. Once i passes
                     ' 483, offset plus count exceeds the buffer, Read throws ArgumentException,
                     ' and the exchange ends as "Other".
-                    n = RS232.Read(data, i, 30)
-                    i += n
-                    If n > 0 Then
+                    bytesRead = RS232.Read(reply, i, 30)
+                    i += bytesRead
+                    If bytesRead > 0 Then
                         ' The pause lets the rest of a frame arrive before BytesToRead is checked.
                         ' At 8N1 a byte is 10 bits, about 4.2 ms at 2400 baud and about 1 ms at
                         ' 9600, so slower rates get the longer pause.
@@ -105,36 +105,36 @@ Partial Public Class Form1
                         Else
                             CRC.TimeDelay(50)
                         End If
-                        n = RS232.BytesToRead
+                        bytesRead = RS232.BytesToRead
                         ' An empty buffer after the pause is taken as the end of the reply. A
                         ' device that pauses longer than that mid-frame is cut short and fails the
                         ' CRC check.
-                        If n = 0 Then Exit Do
+                        If bytesRead = 0 Then Exit Do
                     End If
                 Loop
 
                 ' i is the total number of bytes received, and it sets how much is checked and
                 ' printed.
-                success = CRC.CheckCRC(data, i, crcx)
+                crcOK = CRC.CheckCRC(reply, i, replyCRC)
                 TextBox548.Text = ""
-                If success Then
+                If crcOK Then
                     Button404.BackColor = Color.Green
                     TextBox548.ForeColor = Color.Black
                     For j = 0 To i - 1
-                        TextBox548.Text &= data(j) & ","
+                        TextBox548.Text &= reply(j) & ","
                     Next
-                    ' Output is the received bytes as decimal values, followed by the two crcx
+                    ' Output is the received bytes as decimal values, followed by the two replyCRC
                     ' values in parentheses.
-                    TextBox548.Text = TextBox548.Text & "(" & crcx(0) & "),(" & crcx(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text &= "(Right CRC)"
                 Else
                     Button404.BackColor = Color.Red
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text &= "(ERROR CRC)"
                     For j = 0 To i - 1
-                        TextBox548.Text &= data(j) & ","
+                        TextBox548.Text &= reply(j) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & crcx(0) & "),(" & crcx(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 End If
 
 
@@ -169,35 +169,35 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub SetELC()
         Timer1.Stop()
-        Dim n As Integer
-        Dim sp() As String
+        Dim bytesRead As Integer
+        Dim fields() As String
         Dim j As Integer
         Dim i As Integer
-        Dim data(512) As Byte
-        Dim crcx(2) As Byte
-        Dim success As Boolean
-        Dim FF As String
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim crcOK As Boolean
+        Dim elc As String
 
         If RadioButton1.Checked = True Then
-            ' FF is a String, so 0 and &HFF enter the frame as the text "0" and "255".
-            FF = 0
+            ' elc is a String, so 0 and &HFF enter the frame as the text "0" and "255".
+            elc = 0
         ElseIf RadioButton2.Checked = True Then
-            FF = &HFF
+            elc = &HFF
         End If
-        ' With neither radio button checked, FF is Nothing and joins as an empty field.
-        sp = Split(TextBox550.Text & "," & "5,0,59," & FF & ",0", ",")
-        If sp.Length <= 1 OrElse Not RightMsg(sp) Then
+        ' With neither radio button checked, elc is Nothing and joins as an empty field.
+        fields = Split(TextBox550.Text & "," & "5,0,59," & elc & ",0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
 
-            j = sp.Length
-            Dim req(j + 1) As Byte
-            For i = 0 To sp.Length - 1
-                req(i) = sp(i)
+            j = fields.Length
+            Dim request(j + 1) As Byte
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
-            CRC.GetCRC(req, j)
+            CRC.GetCRC(request, j)
             If (RS232.IsOpen = True) Then RS232.Close()
             Try
                 ' Assign one by one.
@@ -211,42 +211,42 @@ Partial Public Class Form1
                 RS232.ReadTimeout = ComboBox127.Text
 
                 RS232.Open()
-                RS232.Write(req, 0, req.Length)
-                n = 0
+                RS232.Write(request, 0, request.Length)
+                bytesRead = 0
                 i = 0
                 Do
-                    n = RS232.Read(data, i, 30)
-                    i += n
-                    If n > 0 Then
+                    bytesRead = RS232.Read(reply, i, 30)
+                    i += bytesRead
+                    If bytesRead > 0 Then
                         If CDbl(ComboBox113.Text) <= 2400 Then
                             CRC.TimeDelay(100)
                         Else
                             CRC.TimeDelay(50)
                         End If
-                        n = RS232.BytesToRead
-                        If n = 0 Then Exit Do
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit Do
                     End If
                 Loop
 
-                success = CRC.CheckCRC(data, i, crcx)
+                crcOK = CRC.CheckCRC(reply, i, replyCRC)
                 TextBox548.Text = ""
-                If success Then
+                If crcOK Then
 
                     PictureBox1.BackColor = Color.Green
                     TextBox548.ForeColor = Color.Black
                     For j = 0 To i - 1
-                        TextBox548.Text &= data(j) & ","
+                        TextBox548.Text &= reply(j) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & crcx(0) & "),(" & crcx(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text &= "(Right CRC)"
                 Else
                     PictureBox1.BackColor = Color.Red
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text &= "(ERROR CRC)"
                     For j = 0 To i - 1
-                        TextBox548.Text &= data(j) & ","
+                        TextBox548.Text &= reply(j) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & crcx(0) & "),(" & crcx(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 End If
 
 
@@ -599,27 +599,27 @@ Partial Public Class Form1
         ' other) is the number of calls that never reached an outcome inside the Try, such as a
         ' message that the check refused.
         count = count + 1
-        Dim n As Integer
-        Dim sp() As String
+        Dim bytesRead As Integer
+        Dim fields() As String
         Dim j As Integer
         Dim i As Integer
-        Dim data(512) As Byte
-        Dim crcx(2) As Byte
-        Dim success As Boolean
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim crcOK As Boolean
         ' The fixed fields 5,0,55,0,0 follow the address fields typed in TextBox550.
-        sp = Split(TextBox550.Text & "," & "5,0,55,0,0", ",")
-        If sp.Length <= 1 OrElse Not RightMsg(sp) Then
+        fields = Split(TextBox550.Text & "," & "5,0,55,0,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
 
-            j = sp.Length
-            Dim req(j + 1) As Byte
-            For i = 0 To sp.Length - 1
-                req(i) = sp(i)
+            j = fields.Length
+            Dim request(j + 1) As Byte
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
-            CRC.GetCRC(req, j)
+            CRC.GetCRC(request, j)
             If (RS232.IsOpen = True) Then RS232.Close()
             Try
                 ' Assign one by one.
@@ -633,34 +633,34 @@ Partial Public Class Form1
                 RS232.ReadTimeout = ComboBox127.Text
 
                 RS232.Open()
-                RS232.Write(req, 0, req.Length)
-                n = 0
+                RS232.Write(request, 0, request.Length)
+                bytesRead = 0
                 i = 0
                 Do
-                    n = RS232.Read(data, i, 30)
-                    i += n
-                    If n > 0 Then
+                    bytesRead = RS232.Read(reply, i, 30)
+                    i += bytesRead
+                    If bytesRead > 0 Then
                         If CDbl(ComboBox113.Text) <= 2400 Then
                             CRC.TimeDelay(100)
                         Else
                             CRC.TimeDelay(50)
                         End If
-                        n = RS232.BytesToRead
-                        If n = 0 Then Exit Do
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit Do
                     End If
                 Loop
 
-                success = CRC.CheckCRC(data, i, crcx)
+                crcOK = CRC.CheckCRC(reply, i, replyCRC)
                 TextBox548.Text = ""
-                If success Then
+                If crcOK Then
                     Button409.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
                     For j = 0 To i - 1
-                        TextBox548.Text &= data(j) & ","
+                        TextBox548.Text &= reply(j) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & crcx(0) & "),(" & crcx(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text &= "(Right CRC)"
                     ' Only a reply that passes CheckCRC counts as a success. A partial or corrupt
                     ' reply goes to ercrc.
@@ -672,9 +672,9 @@ Partial Public Class Form1
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text &= "(ERROR CRC)"
                     For j = 0 To i - 1
-                        TextBox548.Text &= data(j) & ","
+                        TextBox548.Text &= reply(j) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & crcx(0) & "),(" & crcx(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
                 End If
 

@@ -83,25 +83,25 @@ Partial Public Class Form1
     Private Sub Button403_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button403.Click
         Timer1.Stop()
 
-        Dim tim As Integer
-        Dim RC_size, start_data As Integer
-        Dim Rx_buff(512) As Byte
-        Dim CRC_byte(2) As Byte
-        Dim aa As Boolean
-        Dim ss As Integer
-        Dim BB1, BB2, BB3, BB4 As String
+        Dim pulseCount As Integer
+        Dim fieldCount, i As Integer
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim crcOK As Boolean
+        Dim bytesRead As Integer
+        Dim byte1, byte2, byte3, byte4 As String
 
         Try
             ' Text that is not a number throws here and is reported as "Error" before anything is
             ' sent.
-            tim = TextBox551.Text * 1
+            pulseCount = TextBox551.Text * 1
 
-            ' Splits tim into four bytes, most significant first. For example, 305419896 gives
-            ' BB1=18, BB2=52, BB3=86 and BB4=120.
-            BB1 = tim \ 16777216
-            BB2 = (tim Mod 16777216) \ 65536
-            BB3 = (tim Mod 16777216 Mod 65536) \ 256
-            BB4 = tim Mod 16777216 Mod 65536 Mod 256
+            ' Splits pulseCount into four bytes, most significant first. For example, 305419896 gives
+            ' byte1=18, byte2=52, byte3=86 and byte4=120.
+            byte1 = pulseCount \ 16777216
+            byte2 = (pulseCount Mod 16777216) \ 65536
+            byte3 = (pulseCount Mod 16777216 Mod 65536) \ 256
+            byte4 = pulseCount Mod 16777216 Mod 65536 Mod 256
         Catch ex As Exception
             MsgBox("Error")
             Exit Sub
@@ -109,24 +109,24 @@ Partial Public Class Form1
 
         ' The frame is the address fields, then 16,0,0,0,2,4, then the value. The value goes low
         ' 16-bit word first, each word high byte first, so 305419896 is sent as 86,120,18,52.
-        Dim DeliverC As String() = Split(TextBox550.Text & ",16,0,0,0,2,4," & BB3 & "," & BB4 & "," & BB1 & "," & BB2 & "", ",")
+        Dim fields As String() = Split(TextBox550.Text & ",16,0,0,0,2,4," & byte3 & "," & byte4 & "," & byte1 & "," & byte2 & "", ",")
 
-        If DeliverC.Length <= 3 OrElse Not RightMsg(DeliverC) Then
+        If fields.Length <= 3 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
 
-        RC_size = DeliverC.Length
-        ' The array has RC_size + 2 elements. GetCRC is given only the RC_size payload bytes, and
+        fieldCount = fields.Length
+        ' The array has fieldCount + 2 elements. GetCRC is given only the fieldCount payload bytes, and
         ' the whole array, including the last two bytes, is written.
-        Dim DeviceData(RC_size + 1) As Byte
-        For start_data = 0 To DeliverC.Length - 1
+        Dim request(fieldCount + 1) As Byte
+        For i = 0 To fields.Length - 1
             ' Each field must be a whole number from 0 to 255 for CByte to accept it.
-            DeviceData(start_data) = CByte(DeliverC(start_data))
+            request(i) = CByte(fields(i))
         Next
-        CRC.GetCRC(DeviceData, RC_size)
+        CRC.GetCRC(request, fieldCount)
 
         ' The port is closed first because PortName and the other settings are then reassigned
         ' before Open.
@@ -143,43 +143,43 @@ Partial Public Class Form1
             ' reply byte.
             RS232.ReadTimeout = CInt(ComboBox127.Text)
             RS232.Open()
-            RS232.Write(DeviceData, 0, DeviceData.Length)
-            ss = 0
-            Dim bytes_index As Integer = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            Dim received As Integer = 0
             ' Reads up to 30 bytes at a time into the 513-byte buffer. After each chunk it pauses,
             ' then stops once nothing more is waiting. A meter that never answers raises
             ' TimeoutException.
             Do
-                ss = RS232.Read(Rx_buff, bytes_index, 30)
-                bytes_index = bytes_index + ss
-                If ss > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     ' The longer pause at low baud rates lets a frame finish arriving. At 2400
                     ' baud with 8N1, a byte takes about 4.2 ms, so 100 ms covers about 24 bytes.
                     If CDbl(ComboBox113.Text) <= 2400 Then CRC.TimeDelay(100) Else CRC.TimeDelay(50)
-                    ss = RS232.BytesToRead
-                    If ss = 0 Then Exit Do
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then Exit Do
                 End If
             Loop
-            ' CRC_byte is filled with the two bytes that are shown after the data in both
+            ' replyCRC is filled with the two bytes that are shown after the data in both
             ' outcomes.
-            aa = CRC.CheckCRC(Rx_buff, bytes_index, CRC_byte)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If aa = True Then
+            If crcOK = True Then
                 Button403.BackColor = Color.Green
                 TextBox548.ForeColor = Color.Black
-                For start_data = 0 To bytes_index - 1
-                    TextBox548.Text = TextBox548.Text & Rx_buff(start_data) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & CRC_byte(0) & "),(" & CRC_byte(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
             Else
                 Button403.BackColor = Color.Red
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For start_data = 0 To bytes_index - 1
-                    TextBox548.Text = TextBox548.Text & Rx_buff(start_data) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & CRC_byte(0) & "),(" & CRC_byte(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
             End If
             RS232.Close()
         Catch ex As TimeoutException
@@ -200,33 +200,33 @@ Partial Public Class Form1
     Private Sub Button405_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button405.Click
         Timer1.Stop()
 
-        Dim RC_size, start_data As Integer
-        Dim Rx_buff(512) As Byte
-        Dim CRC_byte(2) As Byte
-        Dim aa As Boolean
-        Dim ss As Integer
+        Dim fieldCount, i As Integer
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim crcOK As Boolean
+        Dim bytesRead As Integer
 
-        Dim BB As String
+        Dim elc As String
         ' ComboBox2 index 0 sends 0 and index 1 sends 255 in the fourth field after the address.
-        If ComboBox2.SelectedIndex = 0 Then BB = 0 Else If ComboBox2.SelectedIndex = 1 Then BB = 255
+        If ComboBox2.SelectedIndex = 0 Then elc = 0 Else If ComboBox2.SelectedIndex = 1 Then elc = 255
 
         ' The frame is the address fields, then 5,0,59, the selected value, and 0.
-        Dim DeliverC As String() = Split(TextBox550.Text & ",5,0,59," & BB & ",0", ",")
+        Dim fields As String() = Split(TextBox550.Text & ",5,0,59," & elc & ",0", ",")
 
-        If DeliverC.Length <= 1 OrElse Not RightMsg(DeliverC) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
 
-        RC_size = DeliverC.Length
-        Dim DeviceData(RC_size + 1) As Byte
-        For start_data = 0 To DeliverC.Length - 1
-            DeviceData(start_data) = CByte(DeliverC(start_data))
+        fieldCount = fields.Length
+        Dim request(fieldCount + 1) As Byte
+        For i = 0 To fields.Length - 1
+            request(i) = CByte(fields(i))
         Next
         ' The CRC is computed over the payload the same way as for the Button403 frame.
-        CRC.GetCRC(DeviceData, RC_size)
+        CRC.GetCRC(request, fieldCount)
 
         If RS232.IsOpen Then RS232.Close()
 
@@ -239,38 +239,38 @@ Partial Public Class Form1
             RS232.StopBits = IO.Ports.StopBits.One
             RS232.ReadTimeout = CInt(ComboBox127.Text)
             RS232.Open()
-            RS232.Write(DeviceData, 0, DeviceData.Length)
-            ss = 0
-            Dim bytes_index As Integer = 0
+            RS232.Write(request, 0, request.Length)
+            bytesRead = 0
+            Dim received As Integer = 0
             Do
                 ' Same receive loop as in Button403_Click, including the pause that depends on the
                 ' baud rate.
-                ss = RS232.Read(Rx_buff, bytes_index, 30)
-                bytes_index = bytes_index + ss
-                If ss > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If CDbl(ComboBox113.Text) <= 2400 Then CRC.TimeDelay(100) Else CRC.TimeDelay(50)
-                    ss = RS232.BytesToRead
-                    If ss = 0 Then Exit Do
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then Exit Do
                 End If
             Loop
-            aa = CRC.CheckCRC(Rx_buff, bytes_index, CRC_byte)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If aa = True Then
+            If crcOK = True Then
                 Button405.BackColor = Color.Green
                 TextBox548.ForeColor = Color.Black
-                For start_data = 0 To bytes_index - 1
-                    TextBox548.Text = TextBox548.Text & Rx_buff(start_data) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & CRC_byte(0) & "),(" & CRC_byte(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text & "(Right CRC)"
             Else
                 Button405.BackColor = Color.Red
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                For start_data = 0 To bytes_index - 1
-                    TextBox548.Text = TextBox548.Text & Rx_buff(start_data) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text = TextBox548.Text & "(" & CRC_byte(0) & "),(" & CRC_byte(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
             End If
             RS232.Close()
         Catch ex As TimeoutException
