@@ -11,20 +11,20 @@ Partial Public Class Form1
         Timer1.Stop()
         Timer2.Stop()
         count += 1
-        Dim tmp As Integer
-        Dim str() As String
-        Dim CRC16() As Byte
+        Dim bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
         Dim i As Integer
-        Dim len As Integer
-        Dim Res(512) As Byte
-        ReDim CRC16(2)
+        Dim fieldCount As Integer
+        Dim reply(512) As Byte
+        ReDim replyCRC(2)
 
 
         ' The typed fields come first. For example, "1" gives "1,16,0,55,0,1,2,0,0", which is 9
         ' fields. Because the tail always holds commas, the split always has more than one
         ' element.
-        str = Split(TextBox550.Text + ",16,0,55,0,1,2,0,0", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        fields = Split(TextBox550.Text + ",16,0,55,0,1,2,0,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
 
@@ -32,19 +32,19 @@ Partial Public Class Form1
             Timer1.Start()
             Timer2.Start()
 
-            len = str.Length
-            ' VB declares the upper bound, so Msg has len + 2 bytes: the parsed fields and two
+            fieldCount = fields.Length
+            ' VB declares the upper bound, so request has fieldCount + 2 bytes: the parsed fields and two
             ' trailing bytes. All of them are written to the port, for example 11 bytes for the 9
             ' fields above.
-            Dim Msg(len + 1) As Byte
+            Dim request(fieldCount + 1) As Byte
 
-            For i = 0 To str.Length - 1
+            For i = 0 To fields.Length - 1
                 ' A field that does not convert to a Byte, such as an empty TextBox550 or a value
                 ' outside 0 to 255, is refused by the check above, so no outcome counter changes.
-                Msg(i) = str(i)
+                request(i) = fields(i)
             Next
 
-            Call Me.CRC.GetCRC(Msg, len)
+            Call Me.CRC.GetCRC(request, fieldCount)
             ' SerialPort does not allow PortName to change while the port is open, so any earlier
             ' session is closed first.
             If RS232.IsOpen Then RS232.Close()
@@ -59,18 +59,18 @@ Partial Public Class Form1
                 RS232.ReadTimeout = ComboBox127.Text
 
                 RS232.Open()
-                RS232.Write(Msg, 0, Msg.Length)
+                RS232.Write(request, 0, request.Length)
 
-                tmp = 0
+                bytesRead = 0
                 i = 0
                 ' Read blocks until at least one byte arrives. Later reads run only after
                 ' BytesToRead was non-zero, so only the first read can raise TimeoutException.
                 While True
-                    ' Res holds 513 bytes and each read asks for 30 at offset i. A reply longer
+                    ' reply holds 513 bytes and each read asks for 30 at offset i. A reply longer
                     ' than 483 bytes therefore makes Read throw, and it is counted as other.
-                    tmp = RS232.Read(Res, i, 30)
-                    i += tmp
-                    If tmp > 0 Then
+                    bytesRead = RS232.Read(reply, i, 30)
+                    i += bytesRead
+                    If bytesRead > 0 Then
                         ' The pause after each chunk lets the rest of the reply arrive before
                         ' BytesToRead is checked. Rates of 2400 and below get the longer pause.
                         If ComboBox113.Text <= 2400 Then
@@ -79,29 +79,29 @@ Partial Public Class Form1
                             Call CRC.TimeDelay(50)
                         End If
 
-                        tmp = RS232.BytesToRead
-                        If tmp = 0 Then Exit While
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit While
                     End If
                 End While
 
 
                 ' i is now the total number of bytes received and is the length passed to the
                 ' check.
-                Dim Checked As Boolean = CRC.CheckCRC(Res, i, CRC16)
+                Dim crcOK As Boolean = CRC.CheckCRC(reply, i, replyCRC)
 
 
                 TextBox548.Text = ""
-                If Checked Then
+                If crcOK Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
                     ' The upper bound is evaluated once, before i is reused as the loop variable.
-                    ' With 5 bytes received, this prints Res(0) to Res(4).
+                    ' With 5 bytes received, this prints reply(0) to reply(4).
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text + "(Right CRC)"
                     counts += 1
                 Else
@@ -111,9 +111,9 @@ Partial Public Class Form1
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     ercrc += 1
 
                 End If
@@ -159,17 +159,17 @@ Partial Public Class Form1
         Timer1.Stop()
         Timer2.Stop()
         count += 1
-        Dim tmp As Integer
-        Dim str() As String
-        Dim CRC16() As Byte
+        Dim bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
         Dim i As Integer
-        Dim len As Integer
-        Dim Res(512) As Byte
-        ReDim CRC16(2)
+        Dim fieldCount As Integer
+        Dim reply(512) As Byte
+        ReDim replyCRC(2)
 
 
-        str = Split(TextBox550.Text + ",16,0,55,0,1,2,0,0", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        fields = Split(TextBox550.Text + ",16,0,55,0,1,2,0,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
 
@@ -177,14 +177,14 @@ Partial Public Class Form1
             Timer1.Start()
             Timer2.Start()
 
-            len = str.Length
-            Dim Msg(len + 1) As Byte
+            fieldCount = fields.Length
+            Dim request(fieldCount + 1) As Byte
 
-            For i = 0 To str.Length - 1
-                Msg(i) = str(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
 
-            Call Me.CRC.GetCRC(Msg, len)
+            Call Me.CRC.GetCRC(request, fieldCount)
             If RS232.IsOpen Then RS232.Close()
             Try
                 RS232.PortName = ComboBox114.Text
@@ -195,40 +195,40 @@ Partial Public Class Form1
                 RS232.ReadTimeout = ComboBox127.Text
 
                 RS232.Open()
-                RS232.Write(Msg, 0, Msg.Length)
+                RS232.Write(request, 0, request.Length)
 
-                tmp = 0
+                bytesRead = 0
                 i = 0
                 While True
-                    tmp = RS232.Read(Res, i, 30)
-                    i += tmp
-                    If tmp > 0 Then
+                    bytesRead = RS232.Read(reply, i, 30)
+                    i += bytesRead
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             Call CRC.TimeDelay(100)
                         Else
                             Call CRC.TimeDelay(50)
                         End If
 
-                        tmp = RS232.BytesToRead
-                        If tmp = 0 Then Exit While
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit While
                     End If
                 End While
 
 
-                Dim Checked As Boolean = CRC.CheckCRC(Res, i, CRC16)
+                Dim crcOK As Boolean = CRC.CheckCRC(reply, i, replyCRC)
 
 
                 TextBox548.Text = ""
-                If Checked Then
+                If crcOK Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
                     ' Bound taken before i is reused, as in AMR130WrBR962.
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text + "(Right CRC)"
                     counts += 1
                 Else
@@ -238,9 +238,9 @@ Partial Public Class Form1
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     ercrc += 1
                     Call Timer2.Stop()
                 End If
@@ -281,31 +281,31 @@ Partial Public Class Form1
     Private Sub AMR130RBRClose1()
         Timer1.Stop()
         count += 1
-        Dim tmp As Integer
-        Dim str() As String
-        Dim CRC16() As Byte
+        Dim bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
         Dim i As Integer
-        Dim len As Integer
-        Dim Res(512) As Byte
-        ReDim CRC16(2)
+        Dim fieldCount As Integer
+        Dim reply(512) As Byte
+        ReDim replyCRC(2)
 
         ' For example, "1" gives "1,5,0,55,255,0", which is 6 fields and an 8-byte message.
-        str = Split(TextBox550.Text + ",5,0,55,255,0", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        fields = Split(TextBox550.Text + ",5,0,55,255,0", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
 
         Else
             Timer1.Start()
 
-            len = str.Length
-            Dim Msg(len + 1) As Byte
+            fieldCount = fields.Length
+            Dim request(fieldCount + 1) As Byte
 
-            For i = 0 To str.Length - 1
-                Msg(i) = str(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
 
-            Call Me.CRC.GetCRC(Msg, len)
+            Call Me.CRC.GetCRC(request, fieldCount)
             If RS232.IsOpen Then RS232.Close()
             Try
                 RS232.PortName = ComboBox114.Text
@@ -316,39 +316,39 @@ Partial Public Class Form1
                 RS232.ReadTimeout = ComboBox127.Text
 
                 RS232.Open()
-                RS232.Write(Msg, 0, Msg.Length)
+                RS232.Write(request, 0, request.Length)
 
-                tmp = 0
+                bytesRead = 0
                 i = 0
                 While True
-                    tmp = RS232.Read(Res, i, 30)
-                    i += tmp
-                    If tmp > 0 Then
+                    bytesRead = RS232.Read(reply, i, 30)
+                    i += bytesRead
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             Call CRC.TimeDelay(100)
                         Else
                             Call CRC.TimeDelay(50)
                         End If
 
-                        tmp = RS232.BytesToRead
-                        If tmp = 0 Then Exit While
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit While
                     End If
                 End While
 
 
-                Dim Checked As Boolean = CRC.CheckCRC(Res, i, CRC16)
+                Dim crcOK As Boolean = CRC.CheckCRC(reply, i, replyCRC)
 
 
                 TextBox548.Text = ""
-                If Checked Then
+                If crcOK Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text + "(Right CRC)"
                     counts += 1
                 Else
@@ -358,9 +358,9 @@ Partial Public Class Form1
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     ercrc += 1
                 End If
 
@@ -406,33 +406,33 @@ Partial Public Class Form1
     Private Sub Button401_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button401.Click
         Timer1.Stop()
         count += 1
-        Dim tmp As Integer
-        Dim str() As String
-        Dim CRC16() As Byte
+        Dim bytesRead As Integer
+        Dim fields() As String
+        Dim replyCRC() As Byte
         Dim i As Integer
-        Dim len As Integer
-        Dim Res(512) As Byte
-        ReDim CRC16(2)
+        Dim fieldCount As Integer
+        Dim reply(512) As Byte
+        ReDim replyCRC(2)
 
 
-        str = Split("255,5,0,10,0,0", ",")
+        fields = Split("255,5,0,10,0,0", ",")
 
-        If str.Length <= 1 Then
+        If fields.Length <= 1 Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
 
         Else
             Timer1.Start()
 
-            len = str.Length
+            fieldCount = fields.Length
             ' 6 fields give an 8-byte message.
-            Dim Msg(len + 1) As Byte
+            Dim request(fieldCount + 1) As Byte
 
-            For i = 0 To str.Length - 1
-                Msg(i) = str(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
 
-            Call Me.CRC.GetCRC(Msg, len)
+            Call Me.CRC.GetCRC(request, fieldCount)
             If RS232.IsOpen Then RS232.Close()
             Try
                 RS232.PortName = ComboBox114.Text
@@ -443,39 +443,39 @@ Partial Public Class Form1
                 RS232.ReadTimeout = 300
 
                 RS232.Open()
-                RS232.Write(Msg, 0, Msg.Length)
+                RS232.Write(request, 0, request.Length)
 
-                tmp = 0
+                bytesRead = 0
                 i = 0
                 While True
-                    tmp = RS232.Read(Res, i, 30)
-                    i += tmp
-                    If tmp > 0 Then
+                    bytesRead = RS232.Read(reply, i, 30)
+                    i += bytesRead
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             Call CRC.TimeDelay(100)
                         Else
                             Call CRC.TimeDelay(50)
                         End If
 
-                        tmp = RS232.BytesToRead
-                        If tmp = 0 Then Exit While
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit While
                     End If
                 End While
 
 
-                Dim Checked As Boolean = CRC.CheckCRC(Res, i, CRC16)
+                Dim crcOK As Boolean = CRC.CheckCRC(reply, i, replyCRC)
 
 
                 TextBox548.Text = ""
-                If Checked Then
+                If crcOK Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text + "(Right CRC)"
                     counts += 1
                 Else
@@ -485,9 +485,9 @@ Partial Public Class Form1
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
                     For i = 0 To (i - 1)
-                        TextBox548.Text = TextBox548.Text & Res(i) & ","
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & CRC16(0) & "),(" & CRC16(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     ercrc += 1
 
                 End If

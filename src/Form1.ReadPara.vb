@@ -15,17 +15,17 @@ Partial Public Class Form1
             Timer1.Stop()
 
 
-            Dim bytRead(512) As Byte  'define the reading frame
-            Dim CRC3 As Boolean
-            Dim Temp1 As String
-            Dim Temp2 As String
-            Dim Temp3 As String
+            Dim reply(512) As Byte  'define the reading frame
+            Dim crcOK As Boolean
+            Dim bits6 As String
+            Dim bits7 As String
+            Dim bits9 As String
 
-            Dim Read As Integer
+            Dim bytesRead As Integer
             ' Splitting the fixed query gives three values. The length check below only matters if
             ' this text is changed to something with no comma.
-            Dim ReadFrame() As String = Split("193, 0, 9", ",")
-            If ReadFrame.Length() <= 1 Then
+            Dim fields() As String = Split("193, 0, 9", ",")
+            If fields.Length() <= 1 Then
                 TextBox548.Text = ""
                 TextBox548.Text = "Please Enter right msg"
                 Exit Sub
@@ -35,10 +35,10 @@ Partial Public Class Form1
 
             Timer1.Start()
 
-            Dim In_Len As Integer = ReadFrame.Length()
-            Dim bytSendCRC((In_Len - 1)) As Byte
-            For i As Integer = 0 To ReadFrame.Length() - 1
-                bytSendCRC(i) = CType(ReadFrame(i), Byte)
+            Dim fieldCount As Integer = fields.Length()
+            Dim request((fieldCount - 1)) As Byte
+            For i As Integer = 0 To fields.Length() - 1
+                request(i) = CType(fields(i), Byte)
             Next
 
             ' PortName cannot be changed while the port is open. A port left open by an earlier
@@ -58,19 +58,19 @@ Partial Public Class Form1
                 RS232.ReadTimeout = 500
                 RS232.Open()
 
-                RS232.Write(bytSendCRC, 0, bytSendCRC.Length())
+                RS232.Write(request, 0, request.Length())
 
 
 
-                Read = 0
-                Dim pos As Integer = 0
+                bytesRead = 0
+                Dim received As Integer = 0
                 Do
                     ' A first read that gets no data within 500 ms throws TimeoutException, which
                     ' shows "Read Timeout" and turns the indicator red.
-                    Read = RS232.Read(bytRead, pos, 50)
+                    bytesRead = RS232.Read(reply, received, 50)
 
-                    pos += Read
-                    If Read > 0 Then
+                    received += bytesRead
+                    If bytesRead > 0 Then
 
                         ' After each chunk, wait for the rest of the reply to arrive. Slower links
                         ' get the longer pause. The loop ends once nothing more is buffered after
@@ -82,176 +82,176 @@ Partial Public Class Form1
                         End If
 
 
-                        Read = RS232.BytesToRead
-                        If Read = 0 Then Exit Do
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit Do
 
                     End If
                 Loop
 
                 TextBox548.Text = ""
-                If CRC3 Then 'CRC with PASS
+                If crcOK Then 'CRC with PASS
                     TextBox548.ForeColor = System.Drawing.Color.Black
-                    For i As Integer = 0 To pos - 1
-                        TextBox548.Text = TextBox548.Text & bytRead(i) & ","
+                    For i As Integer = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
-                    TextBox548.Text = Read
+                    TextBox548.Text = bytesRead
                 Else  'CRC Fail
 
 
                     PictureBox1.BackColor = System.Drawing.Color.Green
-                    For i As Integer = 0 To pos - 1
-                        TextBox548.Text = TextBox548.Text & bytRead(i) & ","
+                    For i As Integer = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
                     Next
                     ' Each flag byte becomes an 8-character binary string with the most
                     ' significant bit first, so Mid position 1 is bit 7. For example, 165 gives
                     ' "10100101".
-                    Temp1 = Convert.ToString(bytRead(6), 2).PadLeft(8, "0")
-                    Temp2 = Convert.ToString(bytRead(7), 2).PadLeft(8, "0")
-                    Temp3 = Convert.ToString(bytRead(9), 2).PadLeft(8, "0")
+                    bits6 = Convert.ToString(reply(6), 2).PadLeft(8, "0")
+                    bits7 = Convert.ToString(reply(7), 2).PadLeft(8, "0")
+                    bits9 = Convert.ToString(reply(9), 2).PadLeft(8, "0")
 
                     ' The device number is big-endian. For example, bytes 1 and 44 give 1 * 256 +
                     ' 44 = 300.
-                    TextBox547.Text = bytRead(3) * 256 + bytRead(4)
-                    TextBox545.Text = bytRead(5)
-                    ComboBox5.Text = bytRead(8)
-                    TextBox549.Text = bytRead(11)
+                    TextBox547.Text = reply(3) * 256 + reply(4)
+                    TextBox545.Text = reply(5)
+                    ComboBox5.Text = reply(8)
+                    TextBox549.Text = reply(11)
 
                     ComboBox122.SelectedIndex = 0
                     ' Bits 7-5 of byte 6 select indexes 0-7 as a 3-bit number. For example, "101"
                     ' selects 5.
-                    If Mid(Temp1, 1, 1) = 0 And Mid(Temp1, 2, 1) = 0 And Mid(Temp1, 3, 1) = 0 Then
+                    If Mid(bits6, 1, 1) = 0 And Mid(bits6, 2, 1) = 0 And Mid(bits6, 3, 1) = 0 Then
                         ComboBox122.SelectedIndex = 0
-                    ElseIf Mid(Temp1, 1, 1) = 0 And Mid(Temp1, 2, 1) = 0 And Mid(Temp1, 3, 1) = 1 Then
+                    ElseIf Mid(bits6, 1, 1) = 0 And Mid(bits6, 2, 1) = 0 And Mid(bits6, 3, 1) = 1 Then
                         ComboBox122.SelectedIndex = 1
-                    ElseIf Mid(Temp1, 1, 1) = 0 And Mid(Temp1, 2, 1) = 1 And Mid(Temp1, 3, 1) = 0 Then
+                    ElseIf Mid(bits6, 1, 1) = 0 And Mid(bits6, 2, 1) = 1 And Mid(bits6, 3, 1) = 0 Then
                         ComboBox122.SelectedIndex = 2
-                    ElseIf Mid(Temp1, 1, 1) = 0 And Mid(Temp1, 2, 1) = 1 And Mid(Temp1, 3, 1) = 1 Then
+                    ElseIf Mid(bits6, 1, 1) = 0 And Mid(bits6, 2, 1) = 1 And Mid(bits6, 3, 1) = 1 Then
                         ComboBox122.SelectedIndex = 3
-                    ElseIf Mid(Temp1, 1, 1) = 1 And Mid(Temp1, 2, 1) = 0 And Mid(Temp1, 3, 1) = 0 Then
+                    ElseIf Mid(bits6, 1, 1) = 1 And Mid(bits6, 2, 1) = 0 And Mid(bits6, 3, 1) = 0 Then
                         ComboBox122.SelectedIndex = 4
-                    ElseIf Mid(Temp1, 1, 1) = 1 And Mid(Temp1, 2, 1) = 0 And Mid(Temp1, 3, 1) = 1 Then
+                    ElseIf Mid(bits6, 1, 1) = 1 And Mid(bits6, 2, 1) = 0 And Mid(bits6, 3, 1) = 1 Then
                         ComboBox122.SelectedIndex = 5
-                    ElseIf Mid(Temp1, 1, 1) = 1 And Mid(Temp1, 2, 1) = 1 And Mid(Temp1, 3, 1) = 0 Then
+                    ElseIf Mid(bits6, 1, 1) = 1 And Mid(bits6, 2, 1) = 1 And Mid(bits6, 3, 1) = 0 Then
                         ComboBox122.SelectedIndex = 6
-                    ElseIf Mid(Temp1, 1, 1) = 1 And Mid(Temp1, 2, 1) = 1 And Mid(Temp1, 3, 1) = 1 Then
+                    ElseIf Mid(bits6, 1, 1) = 1 And Mid(bits6, 2, 1) = 1 And Mid(bits6, 3, 1) = 1 Then
                         ComboBox122.SelectedIndex = 7
                     End If
 
                 End If
 
                 ' Bits 4-3 of byte 6 select the index. Both "00" and "11" select 0.
-                If Mid(Temp1, 4, 1) = 0 And Mid(Temp1, 5, 1) = 0 Then
+                If Mid(bits6, 4, 1) = 0 And Mid(bits6, 5, 1) = 0 Then
                     ComboBox120.SelectedIndex = 0
-                ElseIf Mid(Temp1, 4, 1) = 0 And Mid(Temp1, 5, 1) = 1 Then
+                ElseIf Mid(bits6, 4, 1) = 0 And Mid(bits6, 5, 1) = 1 Then
                     ComboBox120.SelectedIndex = 1
-                ElseIf Mid(Temp1, 4, 1) = 1 And Mid(Temp1, 5, 1) = 0 Then
+                ElseIf Mid(bits6, 4, 1) = 1 And Mid(bits6, 5, 1) = 0 Then
                     ComboBox120.SelectedIndex = 2
-                ElseIf Mid(Temp1, 4, 1) = 1 And Mid(Temp1, 5, 1) = 1 Then
+                ElseIf Mid(bits6, 4, 1) = 1 And Mid(bits6, 5, 1) = 1 Then
                     ComboBox120.SelectedIndex = 0
                 End If
 
                 ' Bits 2-0 of byte 6 give a 3-bit index from 0 to 7.
-                If Mid(Temp1, 6, 1) = 0 And Mid(Temp1, 7, 1) = 0 And Mid(Temp1, 8, 1) = 0 Then
+                If Mid(bits6, 6, 1) = 0 And Mid(bits6, 7, 1) = 0 And Mid(bits6, 8, 1) = 0 Then
                     ComboBox121.SelectedIndex = 0
-                ElseIf Mid(Temp1, 6, 1) = 0 And Mid(Temp1, 7, 1) = 0 And Mid(Temp1, 8, 1) = 1 Then
+                ElseIf Mid(bits6, 6, 1) = 0 And Mid(bits6, 7, 1) = 0 And Mid(bits6, 8, 1) = 1 Then
                     ComboBox121.SelectedIndex = 1
-                ElseIf Mid(Temp1, 6, 1) = 0 And Mid(Temp1, 7, 1) = 1 And Mid(Temp1, 8, 1) = 0 Then
+                ElseIf Mid(bits6, 6, 1) = 0 And Mid(bits6, 7, 1) = 1 And Mid(bits6, 8, 1) = 0 Then
                     ComboBox121.SelectedIndex = 2
-                ElseIf Mid(Temp1, 6, 1) = 0 And Mid(Temp1, 7, 1) = 1 And Mid(Temp1, 8, 1) = 1 Then
+                ElseIf Mid(bits6, 6, 1) = 0 And Mid(bits6, 7, 1) = 1 And Mid(bits6, 8, 1) = 1 Then
                     ComboBox121.SelectedIndex = 3
-                ElseIf Mid(Temp1, 6, 1) = 1 And Mid(Temp1, 7, 1) = 0 And Mid(Temp1, 8, 1) = 0 Then
+                ElseIf Mid(bits6, 6, 1) = 1 And Mid(bits6, 7, 1) = 0 And Mid(bits6, 8, 1) = 0 Then
                     ComboBox121.SelectedIndex = 4
-                ElseIf Mid(Temp1, 6, 1) = 1 And Mid(Temp1, 7, 1) = 0 And Mid(Temp1, 8, 1) = 1 Then
+                ElseIf Mid(bits6, 6, 1) = 1 And Mid(bits6, 7, 1) = 0 And Mid(bits6, 8, 1) = 1 Then
                     ComboBox121.SelectedIndex = 5
-                ElseIf Mid(Temp1, 6, 1) = 1 And Mid(Temp1, 7, 1) = 1 And Mid(Temp1, 8, 1) = 0 Then
+                ElseIf Mid(bits6, 6, 1) = 1 And Mid(bits6, 7, 1) = 1 And Mid(bits6, 8, 1) = 0 Then
                     ComboBox121.SelectedIndex = 6
-                ElseIf Mid(Temp1, 6, 1) = 1 And Mid(Temp1, 7, 1) = 1 And Mid(Temp1, 8, 1) = 1 Then
+                ElseIf Mid(bits6, 6, 1) = 1 And Mid(bits6, 7, 1) = 1 And Mid(bits6, 8, 1) = 1 Then
                     ComboBox121.SelectedIndex = 7
                 End If
 
                 ' Bits 7-6 of byte 7 give an index from 0 to 3.
-                If Mid(Temp2, 1, 1) = 0 And Mid(Temp2, 2, 1) = 0 Then
+                If Mid(bits7, 1, 1) = 0 And Mid(bits7, 2, 1) = 0 Then
                     ComboBox119.SelectedIndex = 0
-                ElseIf Mid(Temp2, 1, 1) = 0 And Mid(Temp2, 2, 1) = 1 Then
+                ElseIf Mid(bits7, 1, 1) = 0 And Mid(bits7, 2, 1) = 1 Then
                     ComboBox119.SelectedIndex = 1
-                ElseIf Mid(Temp2, 1, 1) = 1 And Mid(Temp2, 2, 1) = 0 Then
+                ElseIf Mid(bits7, 1, 1) = 1 And Mid(bits7, 2, 1) = 0 Then
                     ComboBox119.SelectedIndex = 2
-                ElseIf Mid(Temp2, 1, 1) = 1 And Mid(Temp2, 2, 1) = 1 Then
+                ElseIf Mid(bits7, 1, 1) = 1 And Mid(bits7, 2, 1) = 1 Then
                     ComboBox119.SelectedIndex = 3
                 End If
 
-                If Mid(Temp2, 3, 1) = 0 Then
+                If Mid(bits7, 3, 1) = 0 Then
                     ComboBox123.SelectedIndex = 0
-                ElseIf Mid(Temp2, 3, 1) = 1 Then
+                ElseIf Mid(bits7, 3, 1) = 1 Then
                     ComboBox123.SelectedIndex = 1
                 End If
 
                 ' Bits 1-0 of byte 7 give an index from 0 to 3.
-                If Mid(Temp2, 7, 1) = 0 And Mid(Temp2, 8, 1) = 0 Then
+                If Mid(bits7, 7, 1) = 0 And Mid(bits7, 8, 1) = 0 Then
                     ComboBox116.SelectedIndex = 0
-                ElseIf Mid(Temp2, 7, 1) = 0 And Mid(Temp2, 8, 1) = 1 Then
+                ElseIf Mid(bits7, 7, 1) = 0 And Mid(bits7, 8, 1) = 1 Then
                     ComboBox116.SelectedIndex = 1
-                ElseIf Mid(Temp2, 7, 1) = 1 And Mid(Temp2, 8, 1) = 0 Then
+                ElseIf Mid(bits7, 7, 1) = 1 And Mid(bits7, 8, 1) = 0 Then
                     ComboBox116.SelectedIndex = 2
-                ElseIf Mid(Temp2, 7, 1) = 1 And Mid(Temp2, 8, 1) = 1 Then
+                ElseIf Mid(bits7, 7, 1) = 1 And Mid(bits7, 8, 1) = 1 Then
                     ComboBox116.SelectedIndex = 3
                 End If
 
                 ' Bits 7-3 of byte 9 are single on/off flags, one per combo, taken in order from
                 ' position 1 to position 5.
-                If Mid(Temp3, 1, 1) = 0 Then
+                If Mid(bits9, 1, 1) = 0 Then
                     ComboBox124.SelectedIndex = 0
-                ElseIf Mid(Temp3, 1, 1) = 1 Then
+                ElseIf Mid(bits9, 1, 1) = 1 Then
                     ComboBox124.SelectedIndex = 1
                 End If
 
-                If Mid(Temp3, 2, 1) = 0 Then
+                If Mid(bits9, 2, 1) = 0 Then
                     ComboBox115.SelectedIndex = 0
-                ElseIf Mid(Temp3, 2, 1) = 1 Then
+                ElseIf Mid(bits9, 2, 1) = 1 Then
                     ComboBox115.SelectedIndex = 1
                 End If
 
-                If Mid(Temp3, 3, 1) = 0 Then
+                If Mid(bits9, 3, 1) = 0 Then
                     ComboBox126.SelectedIndex = 0
-                ElseIf Mid(Temp3, 3, 1) = 1 Then
+                ElseIf Mid(bits9, 3, 1) = 1 Then
                     ComboBox126.SelectedIndex = 1
                 End If
 
-                If Mid(Temp3, 4, 1) = 0 Then
+                If Mid(bits9, 4, 1) = 0 Then
                     ComboBox125.SelectedIndex = 0
-                ElseIf Mid(Temp3, 4, 1) = 1 Then
+                ElseIf Mid(bits9, 4, 1) = 1 Then
                     ComboBox125.SelectedIndex = 1
                 End If
 
-                If Mid(Temp3, 5, 1) = 0 Then
+                If Mid(bits9, 5, 1) = 0 Then
                     ComboBox118.SelectedIndex = 0
-                ElseIf Mid(Temp3, 5, 1) = 1 Then
+                ElseIf Mid(bits9, 5, 1) = 1 Then
                     ComboBox118.SelectedIndex = 1
                 End If
 
                 ' Bits 2-0 of byte 9 give a 3-bit index from 0 to 7.
-                If Mid(Temp3, 6, 1) = 0 And Mid(Temp3, 7, 1) = 0 And Mid(Temp3, 8, 1) = 0 Then
+                If Mid(bits9, 6, 1) = 0 And Mid(bits9, 7, 1) = 0 And Mid(bits9, 8, 1) = 0 Then
                     ComboBox117.SelectedIndex = 0
-                ElseIf Mid(Temp3, 6, 1) = 0 And Mid(Temp3, 7, 1) = 0 And Mid(Temp3, 8, 1) = 1 Then
+                ElseIf Mid(bits9, 6, 1) = 0 And Mid(bits9, 7, 1) = 0 And Mid(bits9, 8, 1) = 1 Then
                     ComboBox117.SelectedIndex = 1
-                ElseIf Mid(Temp3, 6, 1) = 0 And Mid(Temp3, 7, 1) = 1 And Mid(Temp3, 8, 1) = 0 Then
+                ElseIf Mid(bits9, 6, 1) = 0 And Mid(bits9, 7, 1) = 1 And Mid(bits9, 8, 1) = 0 Then
                     ComboBox117.SelectedIndex = 2
-                ElseIf Mid(Temp3, 6, 1) = 0 And Mid(Temp3, 7, 1) = 1 And Mid(Temp3, 8, 1) = 1 Then
+                ElseIf Mid(bits9, 6, 1) = 0 And Mid(bits9, 7, 1) = 1 And Mid(bits9, 8, 1) = 1 Then
                     ComboBox117.SelectedIndex = 3
-                ElseIf Mid(Temp3, 6, 1) = 1 And Mid(Temp3, 7, 1) = 0 And Mid(Temp3, 8, 1) = 0 Then
+                ElseIf Mid(bits9, 6, 1) = 1 And Mid(bits9, 7, 1) = 0 And Mid(bits9, 8, 1) = 0 Then
                     ComboBox117.SelectedIndex = 4
-                ElseIf Mid(Temp3, 6, 1) = 1 And Mid(Temp3, 7, 1) = 0 And Mid(Temp3, 8, 1) = 1 Then
+                ElseIf Mid(bits9, 6, 1) = 1 And Mid(bits9, 7, 1) = 0 And Mid(bits9, 8, 1) = 1 Then
                     ComboBox117.SelectedIndex = 5
-                ElseIf Mid(Temp3, 6, 1) = 1 And Mid(Temp3, 7, 1) = 1 And Mid(Temp3, 8, 1) = 0 Then
+                ElseIf Mid(bits9, 6, 1) = 1 And Mid(bits9, 7, 1) = 1 And Mid(bits9, 8, 1) = 0 Then
                     ComboBox117.SelectedIndex = 6
-                ElseIf Mid(Temp3, 6, 1) = 1 And Mid(Temp3, 7, 1) = 1 And Mid(Temp3, 8, 1) = 1 Then
+                ElseIf Mid(bits9, 6, 1) = 1 And Mid(bits9, 7, 1) = 1 And Mid(bits9, 8, 1) = 1 Then
                     ComboBox117.SelectedIndex = 7
                 End If
                 ' The list is rebuilt to hold only the channel just read.
                 ComboBox5.Items.Clear()
                 ' With a string and a number, + adds numerically, so the frequency is 850 plus the
                 ' channel. For example, channel 12 shows "12  ｜862Mhz".
-                ComboBox5.Items.Add(bytRead(8) & "  ｜" & ("850" + bytRead(8)) & "Mhz")
+                ComboBox5.Items.Add(reply(8) & "  ｜" & ("850" + reply(8)) & "Mhz")
                 ComboBox5.SelectedIndex = 0
 
                 RS232.Close()
