@@ -13,38 +13,38 @@ Partial Public Class Form1
         ' exit leaves it stopped.
         Timer1.Stop()
         Dim bytesRead As Integer
-        Dim MSG As String()
-        Dim sendArr As Byte()
-        Dim receivedData(512) As Byte
-        Dim ReceivedCRCArr(2) As Byte
-        Dim iSn As Integer
-        Dim iSendSN As Integer
-        Dim iReadIndex As Integer
-        Dim bCheckCRC As Boolean
+        Dim fields As String()
+        Dim request As Byte()
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fieldCount As Integer
+        Dim i As Integer
+        Dim received As Integer
+        Dim crcOK As Boolean
 
         ' The user's text is followed by six fixed fields, so an address of 1 becomes 1,3,0,0,0,2
         ' and yields six fields.
-        MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        fields = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        iSn = MSG.Length
-        ' An upper bound of iSn + 1 gives iSn + 2 bytes, so six fields give eight bytes with the
-        ' last two after the fields. GetCRC is passed the field count, not the array length, and
-        ' the whole array is written to the port.
-        ReDim sendArr(iSn + 1)
+        fieldCount = fields.Length
+        ' An upper bound of fieldCount + 1 gives fieldCount + 2 bytes, so six fields give eight
+        ' bytes with the last two after the fields. GetCRC is passed the field count, not the array
+        ' length, and the whole array is written to the port.
+        ReDim request(fieldCount + 1)
 
-        For iSendSN = 0 To MSG.Length - 1
+        For i = 0 To fields.Length - 1
             ' Each field is converted from text to Byte, so it must be a whole number from 0 to
             ' 255, which the check above makes sure of.
-            sendArr(iSendSN) = MSG(iSendSN)
+            request(i) = fields(i)
         Next
 
-        CRC.GetCRC(sendArr, iSn)
+        CRC.GetCRC(request, fieldCount)
         ' PortName cannot be set while the port is open, so any earlier session is closed first.
         If RS232.IsOpen = True Then
             RS232.Close()
@@ -62,17 +62,17 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text        'Get or set value indicating a timer before an exception is thrown after reading operation does not complete 
             RS232.Open()
             'Write to data to PORT
-            RS232.Write(sendArr, 0, sendArr.Length)
+            RS232.Write(request, 0, request.Length)
             bytesRead = 0
-            iReadIndex = 0
+            received = 0
             ' Read blocks until at least one byte arrives or ReadTimeout expires, so a silent
             ' instrument ends in the TimeoutException handler. Each call asks for up to 30 bytes
             ' at the current offset. Once the offset passes 483, offset plus 30 exceeds the
             ' 513-byte buffer and Read throws, which is reported as Other.
             Do
-                'Read the data which receive from port to receivedData array
-                bytesRead = RS232.Read(receivedData, iReadIndex, 30)
-                iReadIndex = iReadIndex + bytesRead
+                'Read the data which receive from port to reply array
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
                 If bytesRead > 0 Then
                     ' After each chunk the loop waits for a quiet gap and stops if nothing more
                     ' has arrived. At 2400 baud with 8N1 one byte takes about 4.2 ms, so 100 ms is
@@ -88,20 +88,20 @@ Partial Public Class Form1
                     If bytesRead = 0 Then Exit Do 'Check incomming data
                 End If
             Loop
-            ' ReceivedCRCArr has three elements, and only the first two are displayed.
-            bCheckCRC = CRC.CheckCRC(receivedData, iReadIndex, ReceivedCRCArr)
+            ' replyCRC has three elements, and only the first two are displayed.
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = "" 'Text Change
             ' Only a correct reply stops Timer2 and changes ComboBox113's selection. The delay
             ' choice above reads ComboBox113's text, so this can also change the gap used on the
             ' next read.
-            If bCheckCRC Then
+            If crcOK Then
                 TextBox548.ForeColor = Color.Black 'Text black for Correct CRC
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
 
                 Timer2.Stop()
@@ -112,12 +112,12 @@ Partial Public Class Form1
                 ' On a CRC error the label comes before the bytes, while a correct reply has it
                 ' after them.
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
             End If
             ' The port is closed on success too, so the next call can set its own port and rate.
             RS232.Close()
@@ -145,31 +145,31 @@ Partial Public Class Form1
     Private Sub BR243()
         Timer1.Stop()
         Dim bytesRead As Integer
-        Dim MSG As String()
-        Dim sendArr As Byte()
-        Dim receivedData(512) As Byte
-        Dim ReceivedCRCArr(2) As Byte
-        Dim iSn As Integer
-        Dim iSendSN As Integer
-        Dim iReadIndex As Integer
-        Dim bCheckCRC As Boolean
+        Dim fields As String()
+        Dim request As Byte()
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fieldCount As Integer
+        Dim i As Integer
+        Dim received As Integer
+        Dim crcOK As Boolean
 
-        MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        fields = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        iSn = MSG.Length
-        ReDim sendArr(iSn + 1)
+        fieldCount = fields.Length
+        ReDim request(fieldCount + 1)
 
-        For iSendSN = 0 To MSG.Length - 1
-            sendArr(iSendSN) = MSG(iSendSN)
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
 
-        CRC.GetCRC(sendArr, iSn)
+        CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen = True Then
             RS232.Close()
         End If
@@ -184,13 +184,13 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text        'Get or set value indicating a timer before an exception is thrown after reading operation does not complete 
             RS232.Open()
             'Write to data to PORT
-            RS232.Write(sendArr, 0, sendArr.Length)
+            RS232.Write(request, 0, request.Length)
             bytesRead = 0
-            iReadIndex = 0
+            received = 0
             Do
-                'Read the data which receive from port to receivedData array
-                bytesRead = RS232.Read(receivedData, iReadIndex, 30)
-                iReadIndex = iReadIndex + bytesRead
+                'Read the data which receive from port to reply array
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
                 If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
@@ -201,16 +201,16 @@ Partial Public Class Form1
                     If bytesRead = 0 Then Exit Do 'Check incomming data
                 End If
             Loop
-            bCheckCRC = CRC.CheckCRC(receivedData, iReadIndex, ReceivedCRCArr)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = "" 'Text Change
-            If bCheckCRC Then
+            If crcOK Then
                 TextBox548.ForeColor = Color.Black 'Text black for Correct CRC
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
 
                 ' As in BR242, only a correct reply stops Timer2 and changes the selection that
@@ -222,12 +222,12 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red 'Text red for Error CRC
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
             End If
             RS232.Close()
 
@@ -251,31 +251,31 @@ Partial Public Class Form1
     Private Sub BR481()
         Timer1.Stop()
         Dim bytesRead As Integer
-        Dim MSG As String()
-        Dim sendArr As Byte()
-        Dim receivedData(512) As Byte
-        Dim ReceivedCRCArr(2) As Byte
-        Dim iSn As Integer
-        Dim iSendSN As Integer
-        Dim iReadIndex As Integer
-        Dim bCheckCRC As Boolean
+        Dim fields As String()
+        Dim request As Byte()
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fieldCount As Integer
+        Dim i As Integer
+        Dim received As Integer
+        Dim crcOK As Boolean
 
-        MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        fields = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        iSn = MSG.Length
-        ReDim sendArr(iSn + 1)
+        fieldCount = fields.Length
+        ReDim request(fieldCount + 1)
 
-        For iSendSN = 0 To MSG.Length - 1
-            sendArr(iSendSN) = MSG(iSendSN)
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
 
-        CRC.GetCRC(sendArr, iSn)
+        CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen = True Then
             RS232.Close()
         End If
@@ -291,13 +291,13 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text        'Get or set value indicating a timer before an exception is thrown after reading operation does not complete 
             RS232.Open()
             'Write to data to PORT
-            RS232.Write(sendArr, 0, sendArr.Length)
+            RS232.Write(request, 0, request.Length)
             bytesRead = 0
-            iReadIndex = 0
+            received = 0
             Do
-                'Read the data which receive from port to receivedData array
-                bytesRead = RS232.Read(receivedData, iReadIndex, 30)
-                iReadIndex = iReadIndex + bytesRead
+                'Read the data which receive from port to reply array
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
                 If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
@@ -308,16 +308,16 @@ Partial Public Class Form1
                     If bytesRead = 0 Then Exit Do 'Check incomming data
                 End If
             Loop
-            bCheckCRC = CRC.CheckCRC(receivedData, iReadIndex, ReceivedCRCArr)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = "" 'Text Change
-            If bCheckCRC Then
+            If crcOK Then
                 TextBox548.ForeColor = Color.Black 'Text black for Correct CRC
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
 
                 ' Only a correct reply stops Timer2 and moves ComboBox113 to index 1, which
@@ -329,12 +329,12 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red 'Text red for Error CRC
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
             End If
             RS232.Close()
 
@@ -357,31 +357,31 @@ Partial Public Class Form1
     Private Sub BR482()
         Timer1.Stop()
         Dim bytesRead As Integer
-        Dim MSG As String()
-        Dim sendArr As Byte()
-        Dim receivedData(512) As Byte
-        Dim ReceivedCRCArr(2) As Byte
-        Dim iSn As Integer
-        Dim iSendSN As Integer
-        Dim iReadIndex As Integer
-        Dim bCheckCRC As Boolean
+        Dim fields As String()
+        Dim request As Byte()
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fieldCount As Integer
+        Dim i As Integer
+        Dim received As Integer
+        Dim crcOK As Boolean
 
-        MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        fields = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        iSn = MSG.Length
-        ReDim sendArr(iSn + 1)
+        fieldCount = fields.Length
+        ReDim request(fieldCount + 1)
 
-        For iSendSN = 0 To MSG.Length - 1
-            sendArr(iSendSN) = MSG(iSendSN)
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
 
-        CRC.GetCRC(sendArr, iSn)
+        CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen = True Then
             RS232.Close()
         End If
@@ -396,13 +396,13 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text        'Get or set value indicating a timer before an exception is thrown after reading operation does not complete 
             RS232.Open()
             'Write to data to PORT
-            RS232.Write(sendArr, 0, sendArr.Length)
+            RS232.Write(request, 0, request.Length)
             bytesRead = 0
-            iReadIndex = 0
+            received = 0
             Do
-                'Read the data which receive from port to receivedData array
-                bytesRead = RS232.Read(receivedData, iReadIndex, 30)
-                iReadIndex = iReadIndex + bytesRead
+                'Read the data which receive from port to reply array
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
                 If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
@@ -413,16 +413,16 @@ Partial Public Class Form1
                     If bytesRead = 0 Then Exit Do 'Check incomming data
                 End If
             Loop
-            bCheckCRC = CRC.CheckCRC(receivedData, iReadIndex, ReceivedCRCArr)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = "" 'Text Change
-            If bCheckCRC Then
+            If crcOK Then
                 TextBox548.ForeColor = Color.Black 'Text black for Correct CRC
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
 
                 ' As in BR481, a CRC error leaves Timer2 running and ComboBox113 unchanged.
@@ -433,12 +433,12 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red 'Text red for Error CRC
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
             End If
             RS232.Close()
 
@@ -461,31 +461,31 @@ Partial Public Class Form1
     Private Sub BR483()
         Timer1.Stop()
         Dim bytesRead As Integer
-        Dim MSG As String()
-        Dim sendArr As Byte()
-        Dim receivedData(512) As Byte
-        Dim ReceivedCRCArr(2) As Byte
-        Dim iSn As Integer
-        Dim iSendSN As Integer
-        Dim iReadIndex As Integer
-        Dim bCheckCRC As Boolean
+        Dim fields As String()
+        Dim request As Byte()
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fieldCount As Integer
+        Dim i As Integer
+        Dim received As Integer
+        Dim crcOK As Boolean
 
-        MSG = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        fields = Split(TextBox550.Text + ",3,0,0,0,2", ",")
 
-        If MSG.Length <= 1 OrElse Not RightMsg(MSG) Then
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        iSn = MSG.Length
-        ReDim sendArr(iSn + 1)
+        fieldCount = fields.Length
+        ReDim request(fieldCount + 1)
 
-        For iSendSN = 0 To MSG.Length - 1
-            sendArr(iSendSN) = MSG(iSendSN)
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
 
-        CRC.GetCRC(sendArr, iSn)
+        CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen = True Then
             RS232.Close()
         End If
@@ -500,13 +500,13 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text        'Get or set value indicating a timer before an exception is thrown after reading operation does not complete 
             RS232.Open()
             'Write to data to PORT
-            RS232.Write(sendArr, 0, sendArr.Length)
+            RS232.Write(request, 0, request.Length)
             bytesRead = 0
-            iReadIndex = 0
+            received = 0
             Do
-                'Read the data which receive from port to receivedData array
-                bytesRead = RS232.Read(receivedData, iReadIndex, 30)
-                iReadIndex = iReadIndex + bytesRead
+                'Read the data which receive from port to reply array
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
                 If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         CRC.TimeDelay(100)
@@ -517,16 +517,16 @@ Partial Public Class Form1
                     If bytesRead = 0 Then Exit Do 'Check incomming data
                 End If
             Loop
-            bCheckCRC = CRC.CheckCRC(receivedData, iReadIndex, ReceivedCRCArr)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = "" 'Text Change
-            If bCheckCRC Then
+            If crcOK Then
                 TextBox548.ForeColor = Color.Black 'Text black for Correct CRC
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
 
                 ' As in BR481, a CRC error leaves Timer2 running and ComboBox113 unchanged.
@@ -537,12 +537,12 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red 'Text red for Error CRC
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For iSendSN = 0 To iReadIndex - 1
+                For i = 0 To received - 1
                     'Text with Showing the incomming data
-                    TextBox548.Text = TextBox548.Text & receivedData(iSendSN) & ","
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
                 'Text with Showing with the incomming Readed CRC
-                TextBox548.Text = TextBox548.Text & "(" & ReceivedCRCArr(0) & ")," & "(" & ReceivedCRCArr(1) & ")"
+                TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & ")," & "(" & replyCRC(1) & ")"
             End If
             RS232.Close()
 

@@ -11,29 +11,29 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub BR961()
         Timer1.Stop()
-        Dim arraycrc(2) As Byte
-        ' The entered text leads the frame and the fixed fields follow. With "1" entered, str is
-        ' {"1","3","0","0","0","2"} and m is 6. An empty box still yields six items, the first one
-        ' "".
-        Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        Dim replyCRC(2) As Byte
+        ' The entered text leads the frame and the fixed fields follow. With "1" entered, fields is
+        ' {"1","3","0","0","0","2"} and fieldCount is 6. An empty box still yields six items, the
+        ' first one "".
+        Dim fields As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            Dim m As Integer = str.Length
-            ' This holds m+2 bytes: the m fields fill indices 0..m-1 and the last two stay free.
-            ' GetCRC is given m, the field count, not the array length.
-            Dim stance As Byte() = New Byte(m + 1) {}
+            Dim fieldCount As Integer = fields.Length
+            ' This holds fieldCount+2 bytes: the fieldCount fields fill indices 0..fieldCount-1 and
+            ' the last two stay free. GetCRC is given fieldCount, not the array length.
+            Dim request As Byte() = New Byte(fieldCount + 1) {}
 
             Dim i As Integer
-            For i = 0 To str.Length - 1
+            For i = 0 To fields.Length - 1
                 ' Each field converts implicitly to Byte. Text that is empty, non-numeric or
                 ' outside 0–255 is refused by the check above, so the catch blocks and counters
                 ' below never see it.
-                stance(i) = str(i)
+                request(i) = fields(i)
             Next
-            Me.CRC.GetCRC(stance, m)
+            Me.CRC.GetCRC(request, fieldCount)
             ' SerialPort rejects a PortName change while open, so any earlier session is closed
             ' before reconfiguring.
             If RS232.IsOpen Then
@@ -49,19 +49,19 @@ Partial Public Class Form1
                 ' throws inside the Try and is reported as "Other".
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
-                RS232.Write(stance, 0, stance.Length)
-                Dim readsz As Integer = 0
-                Dim reads As Integer = 0
-                ' temp is new on every call, so bytes past reads are zero.
-                Dim temp(512) As Byte
+                RS232.Write(request, 0, request.Length)
+                Dim bytesRead As Integer = 0
+                Dim received As Integer = 0
+                ' reply is new on every call, so bytes past received are zero.
+                Dim reply(512) As Byte
                 Do
                     ' Read blocks until at least one byte arrives or ReadTimeout passes, then
                     ' returns whatever is buffered, possibly part of a reply. Data lands at offset
-                    ' reads. Once reads passes 483, offset plus 30 exceeds the 513-byte buffer and
-                    ' Read throws, which lands in "Other".
-                    readsz = RS232.Read(temp, reads, 30)
-                    reads = reads + readsz
-                    If readsz > 0 Then
+                    ' received. Once received passes 483, offset plus 30 exceeds the 513-byte buffer
+                    ' and Read throws, which lands in "Other".
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
                         ' The delay lets the rest of a frame arrive before BytesToRead is checked.
                         ' The choice follows the rate set on the port. The reply ends only when a
                         ' pause finds nothing pending; otherwise the loop reads again.
@@ -70,22 +70,22 @@ Partial Public Class Form1
                         Else
                             Me.CRC.TimeDelay(50)
                         End If
-                        readsz = RS232.BytesToRead
-                        If readsz = 0 Then
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
                     End If
                 Loop
-                ' arraycrc(0) and arraycrc(1) are shown after the reply bytes in both outcomes.
-                Dim test As Boolean = Me.CRC.CheckCRC(temp, reads, arraycrc)
+                ' replyCRC(0) and replyCRC(1) are shown after the reply bytes in both outcomes.
+                Dim crcOK As Boolean = Me.CRC.CheckCRC(reply, received, replyCRC)
                 TextBox548.Text = ""
-                If test = True Then
+                If crcOK = True Then
                     TextBox548.ForeColor = Color.Black
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text & "(Right CRC)"
                     ' Only a good checksum stops Timer2 and resets ComboBox113 to its first entry.
                     ' A bad one leaves both as they were.
@@ -94,11 +94,11 @@ Partial Public Class Form1
                 Else
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 End If
                 ' Every path closes the port, so the next call can reopen it with fresh settings.
                 RS232.Close()
@@ -125,21 +125,21 @@ Partial Public Class Form1
 
     Private Sub BR962()
         Timer1.Stop()
-        Dim arraycrc(2) As Byte
-        Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        Dim replyCRC(2) As Byte
+        Dim fields As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            Dim m As Integer = str.Length
-            Dim stance As Byte() = New Byte(m + 1) {}
+            Dim fieldCount As Integer = fields.Length
+            Dim request As Byte() = New Byte(fieldCount + 1) {}
 
             Dim i As Integer
-            For i = 0 To str.Length - 1
-                stance(i) = str(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
-            Me.CRC.GetCRC(stance, m)
+            Me.CRC.GetCRC(request, fieldCount)
             If RS232.IsOpen Then
                 RS232.Close()
             End If
@@ -151,45 +151,45 @@ Partial Public Class Form1
                 RS232.StopBits = 1
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
-                RS232.Write(stance, 0, stance.Length)
-                Dim readsz As Integer = 0
-                Dim reads As Integer = 0
-                Dim temp(512) As Byte
+                RS232.Write(request, 0, request.Length)
+                Dim bytesRead As Integer = 0
+                Dim received As Integer = 0
+                Dim reply(512) As Byte
                 Do
-                    readsz = RS232.Read(temp, reads, 30)
-                    reads = reads + readsz
-                    If readsz > 0 Then
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
                         If RS232.BaudRate <= 2400 Then
                             Me.CRC.TimeDelay(100)
                         Else
                             Me.CRC.TimeDelay(50)
                         End If
-                        readsz = RS232.BytesToRead
-                        If readsz = 0 Then
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
                     End If
                 Loop
-                Dim test As Boolean = Me.CRC.CheckCRC(temp, reads, arraycrc)
+                Dim crcOK As Boolean = Me.CRC.CheckCRC(reply, received, replyCRC)
                 TextBox548.Text = ""
-                If test = True Then
+                If crcOK = True Then
                     TextBox548.ForeColor = Color.Black
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text & "(Right CRC)"
                     Timer2.Stop()    '停止计时
                     ComboBox113.SelectedIndex = 0
                 Else
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 End If
                 RS232.Close()
             Catch ex As System.TimeoutException
@@ -212,21 +212,21 @@ Partial Public Class Form1
 
     Private Sub BR963()
         Timer1.Stop()
-        Dim arraycrc(2) As Byte
-        Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        Dim replyCRC(2) As Byte
+        Dim fields As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            Dim m As Integer = str.Length
-            Dim stance As Byte() = New Byte(m + 1) {}
+            Dim fieldCount As Integer = fields.Length
+            Dim request As Byte() = New Byte(fieldCount + 1) {}
 
             Dim i As Integer
-            For i = 0 To str.Length - 1
-                stance(i) = str(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
-            Me.CRC.GetCRC(stance, m)
+            Me.CRC.GetCRC(request, fieldCount)
             If RS232.IsOpen Then
                 RS232.Close()
             End If
@@ -238,45 +238,45 @@ Partial Public Class Form1
                 RS232.StopBits = 1
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
-                RS232.Write(stance, 0, stance.Length)
-                Dim readsz As Integer = 0
-                Dim reads As Integer = 0
-                Dim temp(512) As Byte
+                RS232.Write(request, 0, request.Length)
+                Dim bytesRead As Integer = 0
+                Dim received As Integer = 0
+                Dim reply(512) As Byte
                 Do
-                    readsz = RS232.Read(temp, reads, 30)
-                    reads = reads + readsz
-                    If readsz > 0 Then
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
                         If RS232.BaudRate <= 2400 Then
                             Me.CRC.TimeDelay(100)
                         Else
                             Me.CRC.TimeDelay(50)
                         End If
-                        readsz = RS232.BytesToRead
-                        If readsz = 0 Then
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
                     End If
                 Loop
-                Dim test As Boolean = Me.CRC.CheckCRC(temp, reads, arraycrc)
+                Dim crcOK As Boolean = Me.CRC.CheckCRC(reply, received, replyCRC)
                 TextBox548.Text = ""
-                If test = True Then
+                If crcOK = True Then
                     TextBox548.ForeColor = Color.Black
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text & "(Right CRC)"
                     Timer2.Stop()    '停止计时
                     ComboBox113.SelectedIndex = 0
                 Else
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 End If
                 RS232.Close()
             Catch ex As System.TimeoutException
@@ -306,21 +306,21 @@ Partial Public Class Form1
         ' This is raised before any conversion or send. A frame refused by the check below counts
         ' here but in no other counter.
         count = count + 1
-        Dim arraycrc(2) As Byte
-        Dim str As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        Dim replyCRC(2) As Byte
+        Dim fields As String() = Split(TextBox550.Text + ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            Dim m As Integer = str.Length
-            Dim stance As Byte() = New Byte(m + 1) {}
+            Dim fieldCount As Integer = fields.Length
+            Dim request As Byte() = New Byte(fieldCount + 1) {}
 
             Dim i As Integer
-            For i = 0 To str.Length - 1
-                stance(i) = str(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
-            Me.CRC.GetCRC(stance, m)
+            Me.CRC.GetCRC(request, fieldCount)
             If RS232.IsOpen Then
                 RS232.Close()
             End If
@@ -334,56 +334,56 @@ Partial Public Class Form1
                 RS232.StopBits = 1
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
-                RS232.Write(stance, 0, stance.Length)
-                Dim readsz As Integer = 0
-                Dim reads As Integer = 0
-                Dim temp(512) As Byte
+                RS232.Write(request, 0, request.Length)
+                Dim bytesRead As Integer = 0
+                Dim received As Integer = 0
+                Dim reply(512) As Byte
                 Do
-                    readsz = RS232.Read(temp, reads, 30)
-                    reads = reads + readsz
-                    If readsz > 0 Then
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             Me.CRC.TimeDelay(100)
                         Else
                             Me.CRC.TimeDelay(50)
                         End If
-                        readsz = RS232.BytesToRead
-                        If readsz = 0 Then
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
                     End If
                 Loop
-                Dim test As Boolean = Me.CRC.CheckCRC(temp, reads, arraycrc)
+                Dim crcOK As Boolean = Me.CRC.CheckCRC(reply, received, replyCRC)
                 TextBox548.Text = ""
-                If test = True Then
+                If crcOK = True Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text & "(Right CRC)"
                     counts = counts + 1
-                    ' The high word is temp(5),temp(6) and the low word is temp(3),temp(4). Bytes
-                    ' 3..6 = 18,52,0,1 give 18*256+52+0+65536 = 70196. Double literals keep
-                    ' temp(5)*16777216 from overflowing Integer, since 255*16777216 is above
-                    ' Int32.MaxValue. A short reply that passes the checksum reads the zeros left
-                    ' in temp.
-                    TextBox551.Text = (temp(3) * 256.0 + temp(4) + temp(5) * 16777216.0 + temp(6) * 65536.0) * 1
+                    ' The high word is reply(5),reply(6) and the low word is reply(3),reply(4).
+                    ' Bytes 3..6 = 18,52,0,1 give 18*256+52+0+65536 = 70196. Double literals keep
+                    ' reply(5)*16777216 from overflowing Integer, since 255*16777216 is above
+                    ' Int32.MaxValue. A short reply that passes the checksum reads the zeros left in
+                    ' reply.
+                    TextBox551.Text = (reply(3) * 256.0 + reply(4) + reply(5) * 16777216.0 + reply(6) * 65536.0) * 1
                 Else
                     PictureBox1.BackColor = Color.Red
                     Label21.BackColor = Color.Red
                     Label21.Text = "Device Communication failed!"
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
                 End If
                 RS232.Close()
@@ -412,28 +412,28 @@ Partial Public Class Form1
     End Sub
     ''' <summary>
     ''' ReadAdd differs from ReadPulseCount only in the appended fields and in showing the single
-    ''' byte temp(3) in TextBox2.
+    ''' byte reply(3) in TextBox2.
     ''' </summary>
     Private Sub ReadAdd()
         Timer1.Stop()
         count = count + 1
-        Dim arraycrc(2) As Byte
+        Dim replyCRC(2) As Byte
         ' These fixed fields replace ",3,0,0,0,2". The address byte still comes first, from
         ' TextBox550.
-        Dim str As String() = Split(TextBox550.Text + ",3,0,210,0,1", ",")
-        If str.Length <= 1 OrElse Not RightMsg(str) Then
+        Dim fields As String() = Split(TextBox550.Text + ",3,0,210,0,1", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
         Else
             Timer1.Start()
-            Dim m As Integer = str.Length
-            Dim stance As Byte() = New Byte(m + 1) {}
+            Dim fieldCount As Integer = fields.Length
+            Dim request As Byte() = New Byte(fieldCount + 1) {}
 
             Dim i As Integer
-            For i = 0 To str.Length - 1
-                stance(i) = str(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
-            Me.CRC.GetCRC(stance, m)
+            Me.CRC.GetCRC(request, fieldCount)
             If RS232.IsOpen Then
                 RS232.Close()
             End If
@@ -445,51 +445,51 @@ Partial Public Class Form1
                 RS232.StopBits = 1
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
-                RS232.Write(stance, 0, stance.Length)
-                Dim readsz As Integer = 0
-                Dim reads As Integer = 0
-                Dim temp(512) As Byte
+                RS232.Write(request, 0, request.Length)
+                Dim bytesRead As Integer = 0
+                Dim received As Integer = 0
+                Dim reply(512) As Byte
                 Do
-                    readsz = RS232.Read(temp, reads, 30)
-                    reads = reads + readsz
-                    If readsz > 0 Then
+                    bytesRead = RS232.Read(reply, received, 30)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
                         If ComboBox113.Text <= 2400 Then
                             Me.CRC.TimeDelay(100)
                         Else
                             Me.CRC.TimeDelay(50)
                         End If
-                        readsz = RS232.BytesToRead
-                        If readsz = 0 Then
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then
                             Exit Do
                         End If
                     End If
                 Loop
-                Dim test As Boolean = Me.CRC.CheckCRC(temp, reads, arraycrc)
+                Dim crcOK As Boolean = Me.CRC.CheckCRC(reply, received, replyCRC)
                 TextBox548.Text = ""
-                If test = True Then
+                If crcOK = True Then
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     TextBox548.ForeColor = Color.Black
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     TextBox548.Text = TextBox548.Text & "(Right CRC)"
                     counts = counts + 1
-                    TextBox2.Text = temp(3)
+                    TextBox2.Text = reply(3)
                 Else
                     PictureBox1.BackColor = Color.Red
                     Label21.BackColor = Color.Red
                     Label21.Text = "Device Communication failed!"
                     TextBox548.ForeColor = Color.Red
                     TextBox548.Text = TextBox548.Text & "(ERROR CRC)"
-                    For i = 0 To reads - 1
-                        TextBox548.Text = TextBox548.Text & temp(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                     Next
-                    TextBox548.Text = TextBox548.Text & "(" & arraycrc(0) & "),(" & arraycrc(1) & ")"
+                    TextBox548.Text = TextBox548.Text & "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                     ercrc = ercrc + 1
                 End If
                 RS232.Close()

@@ -33,8 +33,8 @@ Partial Public Class Form1
         Timer2.Start()
         fieldCount = fields.Length
 
-        ' Upper bound fieldCount + 1 makes fieldCount + 2 bytes, so two bytes follow the fields, and Write sends
-        ' the whole array. Nine fields give an 11-byte frame.
+        ' Upper bound fieldCount + 1 makes fieldCount + 2 bytes, so two bytes follow the fields, and
+        ' Write sends the whole array. Nine fields give an 11-byte frame.
         Dim request() As Byte = New Byte(fieldCount + 1) {}
         For i = 0 To fields.Length - 1
             ' Each field must convert to a Byte, 0 to 255.

@@ -12,30 +12,30 @@ Partial Public Class Form1
         ' while the blocking read below is running.
         Timer1.Stop()
         count += 1
-        Dim b(512) As Byte
-        Dim ccrc(2) As Byte
-        Dim strs() As String
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fields() As String
         ' Every entry must be a whole number 0-255. An empty entry, such as one left by an empty
         ' TextBox550 or a doubled comma, is refused by the check below before any conversion.
-        strs = Split(Me.TextBox550.Text + ",3,0,215,0,2", ",")
-        If strs.Length <= 1 OrElse Not RightMsg(strs) Then
+        fields = Split(Me.TextBox550.Text + ",3,0,215,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
 
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        Dim len As Integer = strs.Length
-        ' ass(len + 1) gives len + 2 elements, so two bytes follow the parsed values, and the
-        ' whole array is written.
-        Dim ass(len + 1) As Byte
+        Dim fieldCount As Integer = fields.Length
+        ' request(fieldCount + 1) gives fieldCount + 2 elements, so two bytes follow the parsed
+        ' values, and the whole array is written.
+        Dim request(fieldCount + 1) As Byte
 
-        For j As Integer = 0 To strs.Length - 1
-            ass(j) = strs(j)
+        For i As Integer = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
-        CRC.GetCRC(ass, len)
-        Dim intReturn As Integer
-        Dim crccs As Boolean = False
+        CRC.GetCRC(request, fieldCount)
+        Dim received As Integer
+        Dim crcOK As Boolean = False
 
         ' PortName cannot be changed while a SerialPort is open, so the port is closed before it
         ' is reconfigured.
@@ -52,17 +52,17 @@ Partial Public Class Form1
             RS232.StopBits = IO.Ports.StopBits.One
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(ass, 0, ass.Length)
-            Dim byte_read As Integer = 0
-            intReturn = 0
+            RS232.Write(request, 0, request.Length)
+            Dim bytesRead As Integer = 0
+            received = 0
             Do
                 ' Read blocks until at least one byte arrives or ReadTimeout expires; the timeout
                 ' goes to the TimeoutException branch. Each call asks for up to 30 bytes at the
-                ' running offset. b holds 513 bytes, so once more than 483 have been collected the
-                ' next read throws and counts as "Other".
-                byte_read = RS232.Read(b, intReturn, 30)
-                intReturn += byte_read
-                If byte_read > 0 Then
+                ' running offset. reply holds 513 bytes, so once more than 483 have been collected
+                ' the next read throws and counts as "Other".
+                bytesRead = RS232.Read(reply, received, 30)
+                received += bytesRead
+                If bytesRead > 0 Then
                     ' After data arrives the code pauses, then treats the reply as complete when
                     ' nothing more is buffered. At 2400 baud with 8N1 framing one byte takes about
                     ' 4.2 ms (10 bits / 2400), so slow links get the longer pause.
@@ -72,42 +72,42 @@ Partial Public Class Form1
                         CRC.TimeDelay(50)
 
                     End If
-                    byte_read = RS232.BytesToRead
-                    If byte_read = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            ' ccrc receives two bytes that are shown beside the reply. Only ccrc(0) and ccrc(1)
-            ' are ever displayed.
-            crccs = CRC.CheckCRC(b, intReturn, ccrc)
+            ' replyCRC receives two bytes that are shown beside the reply. Only replyCRC(0) and
+            ' replyCRC(1) are ever displayed.
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
 
             TextBox548.Text = ""
-            If crccs = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
                 ' The reply is echoed as decimal bytes separated by commas, followed by the two
-                ' ccrc bytes and the verdict.
-                For i As Integer = 0 To intReturn - 1
-                    TextBox548.Text = TextBox548.Text & b(i) & ","
+                ' replyCRC bytes and the verdict.
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                 Next
 
-                TextBox548.Text = TextBox548.Text + "(" & ccrc(0) & ")," + "(" & ccrc(1) & ")"
+                TextBox548.Text = TextBox548.Text + "(" & replyCRC(0) & ")," + "(" & replyCRC(1) & ")"
 
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
                 counts += 1
                 ' Only the values 0, 1 and 2 in byte 3 change the display; any other value leaves
                 ' ComboBox1 and the radio buttons as they were.
-                If b(3) = 0 Then
+                If reply(3) = 0 Then
                     ComboBox1.SelectedIndex = 0
                     RadioButton3.Checked = True
-                ElseIf b(3) = 1 Then
+                ElseIf reply(3) = 1 Then
                     ComboBox1.SelectedIndex = 1
                     RadioButton4.Checked = True
-                ElseIf b(3) = 2 Then
+                ElseIf reply(3) = 2 Then
                     ComboBox1.SelectedIndex = 2
 
                     RadioButton5.Checked = True
@@ -121,12 +121,12 @@ Partial Public Class Form1
                 ' On a mismatch the verdict comes first and the raw bytes follow it, the reverse
                 ' of the success layout.
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For i As Integer = 0 To intReturn - 1
-                    TextBox548.Text = TextBox548.Text & b(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                 Next
 
-                TextBox548.Text = TextBox548.Text + "(" & ccrc(0) & ")," + "(" & ccrc(1) & ")"
+                TextBox548.Text = TextBox548.Text + "(" & replyCRC(0) & ")," + "(" & replyCRC(1) & ")"
                 ercrc += 1
             End If
 
@@ -165,26 +165,26 @@ Partial Public Class Form1
     Private Sub ReadElc()
         Timer1.Stop()
         count += 1
-        Dim b(512) As Byte
-        Dim ccrc(2) As Byte
-        Dim strs() As String
-        strs = Split(Me.TextBox550.Text + ",3,0,52,0,1", ",")
-        If strs.Length <= 1 OrElse Not RightMsg(strs) Then
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fields() As String
+        fields = Split(Me.TextBox550.Text + ",3,0,52,0,1", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
 
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        Dim len As Integer = strs.Length
-        Dim ass(len + 1) As Byte
+        Dim fieldCount As Integer = fields.Length
+        Dim request(fieldCount + 1) As Byte
 
-        For j As Integer = 0 To strs.Length - 1
-            ass(j) = strs(j)
+        For i As Integer = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
-        CRC.GetCRC(ass, len)
-        Dim intReturn As Integer
-        Dim crccs As Boolean = False
+        CRC.GetCRC(request, fieldCount)
+        Dim received As Integer
+        Dim crcOK As Boolean = False
 
         If RS232.IsOpen Then
             RS232.Close()
@@ -197,52 +197,52 @@ Partial Public Class Form1
             RS232.StopBits = IO.Ports.StopBits.One
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(ass, 0, ass.Length)
-            Dim byte_read As Integer = 0
-            intReturn = 0
+            RS232.Write(request, 0, request.Length)
+            Dim bytesRead As Integer = 0
+            received = 0
             Do
-                byte_read = RS232.Read(b, intReturn, 30)
-                intReturn += byte_read
-                If byte_read > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received += bytesRead
+                If bytesRead > 0 Then
                     If ComboBox113.Text <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
 
                     End If
-                    byte_read = RS232.BytesToRead
-                    If byte_read = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            crccs = CRC.CheckCRC(b, intReturn, ccrc)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If crccs = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For i As Integer = 0 To intReturn - 1
-                    TextBox548.Text = TextBox548.Text & b(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                 Next
 
-                TextBox548.Text = TextBox548.Text + "(" & ccrc(0) & ")," + "(" & ccrc(1) & ")"
+                TextBox548.Text = TextBox548.Text + "(" & replyCRC(0) & ")," + "(" & replyCRC(1) & ")"
 
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
                 counts += 1
-                Dim bbb As String
+                Dim bits4 As String
                 ' Byte 4 is turned into 8 binary digits, most significant bit first. The third
                 ' character is therefore bit 5 (value 32). For example, 32 gives "00100000": the
                 ' third character is "1", which selects ComboBox2 index 0 and RadioButton1.
-                bbb = Convert.ToString(b(4), 2).PadLeft(8, "0"c)
+                bits4 = Convert.ToString(reply(4), 2).PadLeft(8, "0"c)
 
                 ' The character is always "0" or "1", so exactly one of these branches runs.
-                If Mid(bbb, 3, 1) = 0 Then
+                If Mid(bits4, 3, 1) = 0 Then
                     ComboBox2.SelectedIndex = 1
                     RadioButton2.Checked = True
-                ElseIf Mid(bbb, 3, 1) = 1 Then
+                ElseIf Mid(bits4, 3, 1) = 1 Then
                     ComboBox2.SelectedIndex = 0
                     RadioButton1.Checked = True
                 End If
@@ -253,12 +253,12 @@ Partial Public Class Form1
                 TextBox548.ForeColor = Color.Red
                 Label21.BackColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For i As Integer = 0 To intReturn - 1
-                    TextBox548.Text = TextBox548.Text & b(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                 Next
 
-                TextBox548.Text = TextBox548.Text + "(" & ccrc(0) & ")," + "(" & ccrc(1) & ")"
+                TextBox548.Text = TextBox548.Text + "(" & replyCRC(0) & ")," + "(" & replyCRC(1) & ")"
                 ercrc += 1
             End If
 
@@ -297,26 +297,26 @@ Partial Public Class Form1
     Private Sub ReadRate()
         Timer1.Stop()
         count += 1
-        Dim b(512) As Byte
-        Dim ccrc(2) As Byte
-        Dim strs() As String
-        strs = Split(Me.TextBox550.Text + ",3,0,208,0,1", ",")
-        If strs.Length <= 1 OrElse Not RightMsg(strs) Then
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        Dim fields() As String
+        fields = Split(Me.TextBox550.Text + ",3,0,208,0,1", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
 
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        Dim len As Integer = strs.Length
-        Dim ass(len + 1) As Byte
+        Dim fieldCount As Integer = fields.Length
+        Dim request(fieldCount + 1) As Byte
 
-        For j As Integer = 0 To strs.Length - 1
-            ass(j) = strs(j)
+        For i As Integer = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
-        CRC.GetCRC(ass, len)
-        Dim intReturn As Integer
-        Dim crccs As Boolean = False
+        CRC.GetCRC(request, fieldCount)
+        Dim received As Integer
+        Dim crcOK As Boolean = False
 
         If RS232.IsOpen Then
             RS232.Close()
@@ -329,57 +329,57 @@ Partial Public Class Form1
             RS232.StopBits = IO.Ports.StopBits.One
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(ass, 0, ass.Length)
-            Dim byte_read As Integer = 0
-            intReturn = 0
+            RS232.Write(request, 0, request.Length)
+            Dim bytesRead As Integer = 0
+            received = 0
             Do
-                byte_read = RS232.Read(b, intReturn, 30)
-                intReturn += byte_read
-                If byte_read > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received += bytesRead
+                If bytesRead > 0 Then
                     If ComboBox113.Text <= 2400 Then
                         CRC.TimeDelay(100)
                     Else
                         CRC.TimeDelay(50)
 
                     End If
-                    byte_read = RS232.BytesToRead
-                    If byte_read = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            crccs = CRC.CheckCRC(b, intReturn, ccrc)
+            crcOK = CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If crccs = True Then
+            If crcOK = True Then
                 PictureBox1.BackColor = Color.Green
                 Label21.BackColor = Color.Green
                 Label21.Text = "Communicating!"
                 TextBox548.ForeColor = Color.Black
-                For i As Integer = 0 To intReturn - 1
-                    TextBox548.Text = TextBox548.Text & b(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                 Next
 
-                TextBox548.Text = TextBox548.Text + "(" & ccrc(0) & ")," + "(" & ccrc(1) & ")"
+                TextBox548.Text = TextBox548.Text + "(" & replyCRC(0) & ")," + "(" & replyCRC(1) & ")"
 
                 TextBox548.Text = TextBox548.Text + "(Right CRC)"
                 counts += 1
 
                 ' Byte 3 is the high byte. For example, bytes 37 and 128 give 37 * 256 + 128 =
                 ' 9600; the largest possible value is 65535.
-                ComboBox3.Text = b(3) * 256 + b(4)
+                ComboBox3.Text = reply(3) * 256 + reply(4)
             Else
                 PictureBox1.BackColor = Color.Red
                 Label21.Text = "Device Communication failed!"
                 TextBox548.ForeColor = Color.Red
                 Label21.BackColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For i As Integer = 0 To intReturn - 1
-                    TextBox548.Text = TextBox548.Text & b(i) & ","
+                For i As Integer = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
 
                 Next
 
-                TextBox548.Text = TextBox548.Text + "(" & ccrc(0) & ")," + "(" & ccrc(1) & ")"
+                TextBox548.Text = TextBox548.Text + "(" & replyCRC(0) & ")," + "(" & replyCRC(1) & ")"
                 ercrc += 1
             End If
 

@@ -33,13 +33,13 @@ Partial Public Class Form1
         Timer1.Stop()
         ' Incremented before validation, so the total can exceed counts + ercrc + lost + other.
         count += 1
-        Dim strArray() As String
-        Dim Receivedata(512) As Byte
-        Dim CRCCheck(2) As Byte
+        Dim fields() As String
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
         ' The fixed tail fields are appended after the typed comma-separated values; each field
         ' must be a whole number 0-255 to fit a Byte.
-        strArray = Split(TextBox550.Text + tail, ",")
-        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
+        fields = Split(TextBox550.Text + tail, ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
@@ -47,16 +47,16 @@ Partial Public Class Form1
         ' Timer1 restarts only after the message is accepted; on the early exit above it stays
         ' stopped.
         Timer1.Start()
-        Dim sendlen As Integer = strArray.Length
-        ' The array has sendlen + 2 slots, and all of them are written, so the frame is the fields
-        ' plus two trailing bytes.
-        Dim Sendata(sendlen + 1) As Byte
-        For temp = 0 To strArray.Length - 1
+        Dim fieldCount As Integer = fields.Length
+        ' The array has fieldCount + 2 slots, and all of them are written, so the frame is the
+        ' fields plus two trailing bytes.
+        Dim request(fieldCount + 1) As Byte
+        For i = 0 To fields.Length - 1
             ' The implicit String-to-Byte conversion cannot throw here: the check above refuses text
             ' or values above 255, and such input is not counted in other.
-            Sendata(temp) = strArray(temp)
+            request(i) = fields(i)
         Next
-        Me.CRC.GetCRC(Sendata, sendlen)
+        Me.CRC.GetCRC(request, fieldCount)
         ' PortName cannot be changed while the port is open, so the port is closed before it is
         ' reconfigured.
         If RS232.IsOpen Then RS232.Close()
@@ -72,20 +72,20 @@ Partial Public Class Form1
             ' TimeoutException, which is counted in lost.
             RS232.ReadTimeout = ComboBox127.Text
             RS232.Open()
-            RS232.Write(Sendata, 0, Sendata.Length)
-            Dim bytesread, TotalRecv As Integer
-            bytesread = 0
-            TotalRecv = 0
+            RS232.Write(request, 0, request.Length)
+            Dim bytesRead, received As Integer
+            bytesRead = 0
+            received = 0
             Do
                 ' Each read asks for up to 30 bytes at the running offset. Offset + 30 must fit
                 ' the 513-byte buffer, so a reply longer than about 483 bytes throws and is
                 ' counted as Other.
-                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
-                TotalRecv = TotalRecv + bytesread
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
                 ' The reply is treated as complete when nothing more is buffered after a pause. At
                 ' 1200 baud with 8N1, about 120 bytes/s arrive, so 100 ms covers about 12 byte
                 ' times.
-                If bytesread > 0 Then
+                If bytesRead > 0 Then
                     ' The text is compared as a number. The pause follows the rate selected in
                     ' ComboBox113, not the rate actually set on the port.
                     If ComboBox113.Text <= 2400 Then
@@ -93,35 +93,35 @@ Partial Public Class Form1
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    bytesread = RS232.BytesToRead
-                    If bytesread = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            Dim badcrc As Boolean
-            ' A True result leads to the Right CRC branch. Only CRCCheck(0) and CRCCheck(1) are
+            Dim crcOK As Boolean
+            ' A True result leads to the Right CRC branch. Only replyCRC(0) and replyCRC(1) are
             ' shown.
-            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If badcrc Then
+            If crcOK Then
                 'Good to include CRC in data
                 Button2.BackColor = Color.Green
                 TextBox548.ForeColor = Color.Black
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text += "(Right CRC)"
                 counts += 1
             Else
                 Button2.BackColor = Color.Red
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 ercrc += 1
             End If
             ' The port is closed after every exchange so the next call can change its settings.
@@ -165,24 +165,24 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub BR121()
         Timer1.Stop()
-        Dim strArray() As String
-        Dim Receivedata(512) As Byte
-        Dim CRCCheck(2) As Byte
+        Dim fields() As String
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
         ' This tail differs from the one AMR130RrateClose appends, so the probe sends a different
         ' frame.
-        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
+        fields = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        Dim sendlen As Integer = strArray.Length
-        Dim Sendata(sendlen + 1) As Byte
-        For temp = 0 To strArray.Length - 1
-            Sendata(temp) = strArray(temp)
+        Dim fieldCount As Integer = fields.Length
+        Dim request(fieldCount + 1) As Byte
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
-        Me.CRC.GetCRC(Sendata, sendlen)
+        Me.CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen Then RS232.Close()
         Try
             RS232.PortName = ComboBox114.Text
@@ -194,35 +194,35 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text
 
             RS232.Open()
-            RS232.Write(Sendata, 0, Sendata.Length)
-            Dim bytesread, TotalRecv As Integer
-            bytesread = 0
-            TotalRecv = 0
+            RS232.Write(request, 0, request.Length)
+            Dim bytesRead, received As Integer
+            bytesRead = 0
+            received = 0
             Do
-                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
-                TotalRecv = TotalRecv + bytesread
-                If bytesread > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    bytesread = RS232.BytesToRead
-                    If bytesread = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            Dim badcrc As Boolean
-            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            Dim crcOK As Boolean
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If badcrc Then
+            If crcOK Then
                 'Good to include CRC in data
                 TextBox548.ForeColor = Color.Black
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text += "(Right CRC)"
                 ' Timer2 stops only on a valid reply; a bad CRC, timeout or other error leaves it
                 ' running.
@@ -233,10 +233,10 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
             End If
             RS232.Close()
         Catch ex As TimeoutException
@@ -256,22 +256,22 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub BR122()
         Timer1.Stop()
-        Dim strArray() As String
-        Dim Receivedata(512) As Byte
-        Dim CRCCheck(2) As Byte
-        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
+        Dim fields() As String
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        fields = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        Dim sendlen As Integer = strArray.Length
-        Dim Sendata(sendlen + 1) As Byte
-        For temp = 0 To strArray.Length - 1
-            Sendata(temp) = strArray(temp)
+        Dim fieldCount As Integer = fields.Length
+        Dim request(fieldCount + 1) As Byte
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
-        Me.CRC.GetCRC(Sendata, sendlen)
+        Me.CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen Then RS232.Close()
         Try
             RS232.PortName = ComboBox114.Text
@@ -282,35 +282,35 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text
 
             RS232.Open()
-            RS232.Write(Sendata, 0, Sendata.Length)
-            Dim bytesread, TotalRecv As Integer
-            bytesread = 0
-            TotalRecv = 0
+            RS232.Write(request, 0, request.Length)
+            Dim bytesRead, received As Integer
+            bytesRead = 0
+            received = 0
             Do
-                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
-                TotalRecv = TotalRecv + bytesread
-                If bytesread > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    bytesread = RS232.BytesToRead
-                    If bytesread = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            Dim badcrc As Boolean
-            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            Dim crcOK As Boolean
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If badcrc Then
+            If crcOK Then
                 'Good to include CRC in data
                 TextBox548.ForeColor = Color.Black
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text += "(Right CRC)"
                 Timer2.Stop()
 
@@ -318,10 +318,10 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
             End If
             RS232.Close()
         Catch ex As TimeoutException
@@ -341,22 +341,22 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub BR123()
         Timer1.Stop()
-        Dim strArray() As String
-        Dim Receivedata(512) As Byte
-        Dim CRCCheck(2) As Byte
-        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
+        Dim fields() As String
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        fields = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        Dim sendlen As Integer = strArray.Length
-        Dim Sendata(sendlen + 1) As Byte
-        For temp = 0 To strArray.Length - 1
-            Sendata(temp) = strArray(temp)
+        Dim fieldCount As Integer = fields.Length
+        Dim request(fieldCount + 1) As Byte
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
-        Me.CRC.GetCRC(Sendata, sendlen)
+        Me.CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen Then RS232.Close()
         Try
             RS232.PortName = ComboBox114.Text
@@ -367,35 +367,35 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text
 
             RS232.Open()
-            RS232.Write(Sendata, 0, Sendata.Length)
-            Dim bytesread, TotalRecv As Integer
-            bytesread = 0
-            TotalRecv = 0
+            RS232.Write(request, 0, request.Length)
+            Dim bytesRead, received As Integer
+            bytesRead = 0
+            received = 0
             Do
-                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
-                TotalRecv = TotalRecv + bytesread
-                If bytesread > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    bytesread = RS232.BytesToRead
-                    If bytesread = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            Dim badcrc As Boolean
-            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            Dim crcOK As Boolean
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If badcrc Then
+            If crcOK Then
                 'Good to include CRC in data
                 TextBox548.ForeColor = Color.Black
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text += "(Right CRC)"
                 Timer2.Stop()
 
@@ -403,10 +403,10 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
             End If
             RS232.Close()
         Catch ex As TimeoutException
@@ -426,22 +426,22 @@ Partial Public Class Form1
     ''' </summary>
     Private Sub BR241()
         Timer1.Stop()
-        Dim strArray() As String
-        Dim Receivedata(512) As Byte
-        Dim CRCCheck(2) As Byte
-        strArray = Split(TextBox550.Text & ",3,0,0,0,2", ",")
-        If strArray.Length <= 1 OrElse Not RightMsg(strArray) Then
+        Dim fields() As String
+        Dim reply(512) As Byte
+        Dim replyCRC(2) As Byte
+        fields = Split(TextBox550.Text & ",3,0,0,0,2", ",")
+        If fields.Length <= 1 OrElse Not RightMsg(fields) Then
             TextBox548.Text = ""
             TextBox548.Text = "Please Enter right msg"
             Exit Sub
         End If
         Timer1.Start()
-        Dim sendlen As Integer = strArray.Length
-        Dim Sendata(sendlen + 1) As Byte
-        For temp = 0 To strArray.Length - 1
-            Sendata(temp) = strArray(temp)
+        Dim fieldCount As Integer = fields.Length
+        Dim request(fieldCount + 1) As Byte
+        For i = 0 To fields.Length - 1
+            request(i) = fields(i)
         Next
-        Me.CRC.GetCRC(Sendata, sendlen)
+        Me.CRC.GetCRC(request, fieldCount)
         If RS232.IsOpen Then RS232.Close()
         Try
             RS232.PortName = ComboBox114.Text
@@ -452,36 +452,36 @@ Partial Public Class Form1
             RS232.ReadTimeout = ComboBox127.Text
 
             RS232.Open()
-            RS232.Write(Sendata, 0, Sendata.Length)
+            RS232.Write(request, 0, request.Length)
 
-            Dim bytesread, TotalRecv As Integer
-            bytesread = 0
-            TotalRecv = 0
+            Dim bytesRead, received As Integer
+            bytesRead = 0
+            received = 0
             Do
-                bytesread = RS232.Read(Receivedata, TotalRecv, 30)
-                TotalRecv = TotalRecv + bytesread
-                If bytesread > 0 Then
+                bytesRead = RS232.Read(reply, received, 30)
+                received = received + bytesRead
+                If bytesRead > 0 Then
                     If RS232.BaudRate <= 2400 Then
                         Me.CRC.TimeDelay(100)
                     Else
                         Me.CRC.TimeDelay(50)
                     End If
-                    bytesread = RS232.BytesToRead
-                    If bytesread = 0 Then
+                    bytesRead = RS232.BytesToRead
+                    If bytesRead = 0 Then
                         Exit Do
                     End If
                 End If
             Loop
-            Dim badcrc As Boolean
-            badcrc = Me.CRC.CheckCRC(Receivedata, TotalRecv, CRCCheck)
+            Dim crcOK As Boolean
+            crcOK = Me.CRC.CheckCRC(reply, received, replyCRC)
             TextBox548.Text = ""
-            If badcrc Then
+            If crcOK Then
                 'Good to include CRC in data
                 TextBox548.ForeColor = Color.Black
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
                 TextBox548.Text += "(Right CRC)"
                 Timer2.Stop()
 
@@ -489,10 +489,10 @@ Partial Public Class Form1
             Else
                 TextBox548.ForeColor = Color.Red
                 TextBox548.Text = TextBox548.Text + "(ERROR CRC)"
-                For temp = 0 To TotalRecv - 1
-                    TextBox548.Text = TextBox548.Text & Receivedata(temp) & ","
+                For i = 0 To received - 1
+                    TextBox548.Text = TextBox548.Text & reply(i) & ","
                 Next
-                TextBox548.Text &= "(" & CRCCheck(0) & "),(" & CRCCheck(1) & ")"
+                TextBox548.Text &= "(" & replyCRC(0) & "),(" & replyCRC(1) & ")"
             End If
             RS232.Close()
         Catch ex As TimeoutException

@@ -33,9 +33,9 @@ Partial Public Class Form1
             Timer2.Start()
 
             fieldCount = fields.Length
-            ' VB declares the upper bound, so request has fieldCount + 2 bytes: the parsed fields and two
-            ' trailing bytes. All of them are written to the port, for example 11 bytes for the 9
-            ' fields above.
+            ' VB declares the upper bound, so request has fieldCount + 2 bytes: the parsed fields
+            ' and two trailing bytes. All of them are written to the port, for example 11 bytes for
+            ' the 9 fields above.
             Dim request(fieldCount + 1) As Byte
 
             For i = 0 To fields.Length - 1

@@ -21,127 +21,127 @@ Partial Public Class Form1
 
         If RadioButton6.Checked = True Then
             Timer1.Stop()
-            Dim RCmd(512) As Byte
-            Dim A As Integer
-            Dim hex_u As Boolean
+            Dim reply(512) As Byte
+            Dim bytesRead As Integer
+            Dim showRaw As Boolean
 
-            Dim re_1_1 As Integer
-            Dim re_1_2 As Integer
-            Dim re_1_3 As Integer
-            Dim re_1_4 As Integer
-            Dim re_1_5 As Integer
-            Dim re_1_6 As Integer
+            Dim baudBits As Integer
+            Dim parityBits As Integer
+            Dim airRateBits As Integer
+            Dim packetSizeBits As Integer
+            Dim powerBits As Integer
+            Dim channelRssiBits As Integer
 
-            Dim re_2_1 As Integer
-            Dim re_2_2 As Integer
-            Dim re_2_3 As Integer
-            Dim re_2_4 As Integer
-            Dim re_2_5 As Integer
-            Dim re_2_6 As Integer
+            Dim worCycleBits As Integer
+            Dim worRoleBits As Integer
+            Dim lbtBits As Integer
+            Dim relayBits As Integer
+            Dim tranModeBits As Integer
+            Dim dataRssiBits As Integer
 
 
 
             ' Each list maps its SelectedIndex to a field value already shifted to its bit
             ' position. An index with no matching line, such as -1 when nothing is selected,
             ' leaves the field at 0.
-            If ComboBox122.SelectedIndex = 0 Then re_1_1 = &H0
-            If ComboBox122.SelectedIndex = 1 Then re_1_1 = &H20
-            If ComboBox122.SelectedIndex = 2 Then re_1_1 = &H40
-            If ComboBox122.SelectedIndex = 3 Then re_1_1 = &H60
-            If ComboBox122.SelectedIndex = 4 Then re_1_1 = &H80
-            If ComboBox122.SelectedIndex = 5 Then re_1_1 = &HA0
-            If ComboBox122.SelectedIndex = 6 Then re_1_1 = &HC0
-            If ComboBox122.SelectedIndex = 7 Then re_1_1 = &HE0
+            If ComboBox122.SelectedIndex = 0 Then baudBits = &H0
+            If ComboBox122.SelectedIndex = 1 Then baudBits = &H20
+            If ComboBox122.SelectedIndex = 2 Then baudBits = &H40
+            If ComboBox122.SelectedIndex = 3 Then baudBits = &H60
+            If ComboBox122.SelectedIndex = 4 Then baudBits = &H80
+            If ComboBox122.SelectedIndex = 5 Then baudBits = &HA0
+            If ComboBox122.SelectedIndex = 6 Then baudBits = &HC0
+            If ComboBox122.SelectedIndex = 7 Then baudBits = &HE0
 
-            If ComboBox120.SelectedIndex = 0 Then re_1_2 = &H0
-            If ComboBox120.SelectedIndex = 1 Then re_1_2 = &H8
-            If ComboBox120.SelectedIndex = 2 Then re_1_2 = &H10
-            If ComboBox120.SelectedIndex = 3 Then re_1_2 = &H0
+            If ComboBox120.SelectedIndex = 0 Then parityBits = &H0
+            If ComboBox120.SelectedIndex = 1 Then parityBits = &H8
+            If ComboBox120.SelectedIndex = 2 Then parityBits = &H10
+            If ComboBox120.SelectedIndex = 3 Then parityBits = &H0
 
-            If ComboBox121.SelectedIndex = 0 Then re_1_3 = &H0
-            If ComboBox121.SelectedIndex = 1 Then re_1_3 = &H1
-            If ComboBox121.SelectedIndex = 2 Then re_1_3 = &H2
-            If ComboBox121.SelectedIndex = 3 Then re_1_3 = &H3
-            If ComboBox121.SelectedIndex = 4 Then re_1_3 = &H4
-            If ComboBox121.SelectedIndex = 5 Then re_1_3 = &H5
-            If ComboBox121.SelectedIndex = 6 Then re_1_3 = &H6
-            If ComboBox121.SelectedIndex = 7 Then re_1_3 = &H7
+            If ComboBox121.SelectedIndex = 0 Then airRateBits = &H0
+            If ComboBox121.SelectedIndex = 1 Then airRateBits = &H1
+            If ComboBox121.SelectedIndex = 2 Then airRateBits = &H2
+            If ComboBox121.SelectedIndex = 3 Then airRateBits = &H3
+            If ComboBox121.SelectedIndex = 4 Then airRateBits = &H4
+            If ComboBox121.SelectedIndex = 5 Then airRateBits = &H5
+            If ComboBox121.SelectedIndex = 6 Then airRateBits = &H6
+            If ComboBox121.SelectedIndex = 7 Then airRateBits = &H7
 
 
-            If ComboBox119.SelectedIndex = 0 Then re_1_4 = &H0
-            If ComboBox119.SelectedIndex = 1 Then re_1_4 = &H40
-            If ComboBox119.SelectedIndex = 2 Then re_1_4 = &H80
-            If ComboBox119.SelectedIndex = 3 Then re_1_4 = &HC0
+            If ComboBox119.SelectedIndex = 0 Then packetSizeBits = &H0
+            If ComboBox119.SelectedIndex = 1 Then packetSizeBits = &H40
+            If ComboBox119.SelectedIndex = 2 Then packetSizeBits = &H80
+            If ComboBox119.SelectedIndex = 3 Then packetSizeBits = &HC0
 
-            If ComboBox116.SelectedIndex = 0 Then re_1_5 = &H0
-            If ComboBox116.SelectedIndex = 1 Then re_1_5 = &H1
-            If ComboBox116.SelectedIndex = 2 Then re_1_5 = &H2
-            If ComboBox116.SelectedIndex = 3 Then re_1_5 = &H3
+            If ComboBox116.SelectedIndex = 0 Then powerBits = &H0
+            If ComboBox116.SelectedIndex = 1 Then powerBits = &H1
+            If ComboBox116.SelectedIndex = 2 Then powerBits = &H2
+            If ComboBox116.SelectedIndex = 3 Then powerBits = &H3
 
-            If ComboBox123.SelectedIndex = 0 Then re_1_6 = &H0
-            If ComboBox123.SelectedIndex = 1 Then re_1_6 = &H20
+            If ComboBox123.SelectedIndex = 0 Then channelRssiBits = &H0
+            If ComboBox123.SelectedIndex = 1 Then channelRssiBits = &H20
 
-            If ComboBox117.SelectedIndex = 0 Then re_2_1 = &H0
-            If ComboBox117.SelectedIndex = 1 Then re_2_1 = &H1
-            If ComboBox117.SelectedIndex = 2 Then re_2_1 = &H2
-            If ComboBox117.SelectedIndex = 3 Then re_2_1 = &H3
-            If ComboBox117.SelectedIndex = 4 Then re_2_1 = &H4
-            If ComboBox117.SelectedIndex = 5 Then re_2_1 = &H5
-            If ComboBox117.SelectedIndex = 6 Then re_2_1 = &H6
-            If ComboBox117.SelectedIndex = 7 Then re_2_1 = &H7
+            If ComboBox117.SelectedIndex = 0 Then worCycleBits = &H0
+            If ComboBox117.SelectedIndex = 1 Then worCycleBits = &H1
+            If ComboBox117.SelectedIndex = 2 Then worCycleBits = &H2
+            If ComboBox117.SelectedIndex = 3 Then worCycleBits = &H3
+            If ComboBox117.SelectedIndex = 4 Then worCycleBits = &H4
+            If ComboBox117.SelectedIndex = 5 Then worCycleBits = &H5
+            If ComboBox117.SelectedIndex = 6 Then worCycleBits = &H6
+            If ComboBox117.SelectedIndex = 7 Then worCycleBits = &H7
 
-            If ComboBox118.SelectedIndex = 0 Then re_2_2 = &H0
-            If ComboBox118.SelectedIndex = 1 Then re_2_2 = &H8
+            If ComboBox118.SelectedIndex = 0 Then worRoleBits = &H0
+            If ComboBox118.SelectedIndex = 1 Then worRoleBits = &H8
 
-            If ComboBox125.SelectedIndex = 0 Then re_2_3 = &H0
-            If ComboBox125.SelectedIndex = 1 Then re_2_3 = &H10
+            If ComboBox125.SelectedIndex = 0 Then lbtBits = &H0
+            If ComboBox125.SelectedIndex = 1 Then lbtBits = &H10
 
-            If ComboBox126.SelectedIndex = 0 Then re_2_4 = &H0
-            If ComboBox126.SelectedIndex = 1 Then re_2_4 = &H20
+            If ComboBox126.SelectedIndex = 0 Then relayBits = &H0
+            If ComboBox126.SelectedIndex = 1 Then relayBits = &H20
 
-            If ComboBox115.SelectedIndex = 0 Then re_2_5 = &H0
-            If ComboBox115.SelectedIndex = 1 Then re_2_5 = &H40
+            If ComboBox115.SelectedIndex = 0 Then tranModeBits = &H0
+            If ComboBox115.SelectedIndex = 1 Then tranModeBits = &H40
 
-            If ComboBox124.SelectedIndex = 0 Then re_2_6 = &H0
-            If ComboBox124.SelectedIndex = 1 Then re_2_6 = &H80
+            If ComboBox124.SelectedIndex = 0 Then dataRssiBits = &H0
+            If ComboBox124.SelectedIndex = 1 Then dataRssiBits = &H80
 
 
             ' Must be an integer from 0 to 65535. It is split into a high byte and a low byte, so
             ' 1000 gives 3 and 232. Larger values fail the check below.
-            Dim add As Integer = TextBox547.Text
+            Dim id As Integer = TextBox547.Text
 
-            Dim Data_pat0 As String
+            Dim networkId As String
 
-            Dim ADDre1 As String = add \ 256
+            Dim idHigh As String = id \ 256
 
-            Dim ADDre2 As String = add Mod 256
+            Dim idLow As String = id Mod 256
 
             ' Values above 255 are clamped to 255. A negative value fails the check below.
             If TextBox545.Text > 255 Then
-                Data_pat0 = 255
+                networkId = 255
             Else
-                Data_pat0 = TextBox545.Text
+                networkId = TextBox545.Text
             End If
 
             ' The three fields sit in bits 7-5, 4-3 and 2-0, so their sum never carries and equals
             ' their bitwise OR. Example: indexes 5, 1 and 3 give &HA0 + &H8 + &H3 = &HAB = 171.
-            Dim Data_patb As String = (re_1_1 + re_1_2 + re_1_3)
+            Dim byte6 As String = (baudBits + parityBits + airRateBits)
             ' The fields sit in bits 7-6, bit 5 and bits 1-0. The largest sum is &HC0 + &H20 + &H3
             ' = &HE3 = 227.
-            Dim ADDre As String = (re_1_4 + re_1_5 + re_1_6)
+            Dim byte7 As String = (packetSizeBits + powerBits + channelRssiBits)
             ' Only the first two characters of the list text are sent, so they must read as a
             ' number from 0 to 255.
-            Dim sectorSel As String = Mid(ComboBox5.Text, 1, 2)
+            Dim channel As String = Mid(ComboBox5.Text, 1, 2)
             ' Bits 2-0 are followed by single flag bits 3 to 7, so the sum stays within 0 to 255.
-            Dim kSel As String = (re_2_1 + re_2_2 + re_2_3 + re_2_4 + re_2_5 + re_2_6)
+            Dim byte9 As String = (worCycleBits + worRoleBits + lbtBits + relayBits + tranModeBits + dataRssiBits)
 
-            ' The field order is fixed: three constant bytes, address high, address low,
-            ' Data_pat0, Data_patb, ADDre, sectorSel, kSel, then two zero bytes. Reordering the
+            ' The field order is fixed: three constant bytes, idHigh, idLow,
+            ' networkId, byte6, byte7, channel, byte9, then two zero bytes. Reordering the
             ' fields changes the bytes the device receives.
-            Dim w1 As String = "192,0,9," & ADDre1 & "," & ADDre2 & "," & Data_pat0 & "," & Data_patb & "," & ADDre & "," & sectorSel & "," & kSel & ",0,0"
-            Dim Write_CMD() As String = Split(w1, ",", -1)
+            Dim command As String = "192,0,9," & idHigh & "," & idLow & "," & networkId & "," & byte6 & "," & byte7 & "," & channel & "," & byte9 & ",0,0"
+            Dim fields() As String = Split(command, ",", -1)
 
-            If Write_CMD.Length <= 1 OrElse Not RightMsg(Write_CMD) Then
+            If fields.Length <= 1 OrElse Not RightMsg(fields) Then
                 TextBox548.Text = ""
                 TextBox548.Text = "Please Enter right msg"
                 Exit Sub
@@ -150,12 +150,12 @@ Partial Public Class Form1
             ' If the exit above is taken, Timer1 remains stopped.
             Timer1.Start()
 
-            Dim data_length As Integer = Write_CMD.Length
-            Dim Write_CMD_byte(data_length - 1) As Byte
+            Dim fieldCount As Integer = fields.Length
+            Dim request(fieldCount - 1) As Byte
             ' Each decimal string is converted to a Byte; the check above has refused any value
             ' outside 0 to 255 or non-numeric text.
-            For i = 0 To Write_CMD.Length - 1
-                Write_CMD_byte(i) = Write_CMD(i)
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
 
             ' PortName cannot be changed while the port is open, so any earlier session is closed
@@ -174,17 +174,17 @@ Partial Public Class Form1
                 RS232.ReadTimeout = 500
                 RS232.Open()
 
-                RS232.Write(Write_CMD_byte, 0, Write_CMD_byte.Length)
+                RS232.Write(request, 0, request.Length)
 
-                A = 0
-                Dim q As Integer = 0
+                bytesRead = 0
+                Dim received As Integer = 0
                 Do
-                    ' Reads up to 50 bytes at offset q. RCmd holds 513 bytes, so q must stay at
-                    ' most 463, or Read throws ArgumentException and the general handler reports
-                    ' "Other".
-                    A = RS232.Read(RCmd, q, 50)
-                    q = q + A
-                    If A > 0 Then
+                    ' Reads up to 50 bytes at offset received. reply holds 513 bytes, so received
+                    ' must stay at most 463, or Read throws ArgumentException and the general
+                    ' handler reports "Other".
+                    bytesRead = RS232.Read(reply, received, 50)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
 
                         ' ComboBox113.Text is compared as a number. Baud rates below 1000 get the
                         ' larger TimeDelay argument before BytesToRead is checked.
@@ -196,27 +196,27 @@ Partial Public Class Form1
 
                         ' The reply counts as complete once no further bytes are pending after the
                         ' pause. Otherwise the loop reads again at the new offset.
-                        A = RS232.BytesToRead
-                        If A = 0 Then Exit Do
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit Do
                     End If
                 Loop
 
                 TextBox548.Text = ""
-                If hex_u Then
+                If showRaw Then
                     TextBox548.ForeColor = System.Drawing.Color.Black
-                    For i = 0 To q - 1
-                        TextBox548.Text += RCmd(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text += reply(i) & ","
                     Next
 
-                    TextBox548.Text = A
+                    TextBox548.Text = bytesRead
                 Else
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
                     ' Bytes are shown in decimal, each followed by a comma, for example
                     ' "192,0,9,".
-                    For i = 0 To q - 1
-                        TextBox548.Text += RCmd(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text += reply(i) & ","
                     Next
                 End If
                 RS232.Close()
@@ -247,111 +247,111 @@ Partial Public Class Form1
             ' Builds and sends the same bytes as the RadioButton6 branch. A change to the command
             ' layout must be made in all three branches.
             Timer1.Stop()
-            Dim RCmd(512) As Byte
-            Dim A As Integer
-            Dim hex_u As Boolean
+            Dim reply(512) As Byte
+            Dim bytesRead As Integer
+            Dim showRaw As Boolean
 
-            Dim re_1_1 As Integer
-            Dim re_1_2 As Integer
-            Dim re_1_3 As Integer
-            Dim re_1_4 As Integer
-            Dim re_1_5 As Integer
-            Dim re_1_6 As Integer
+            Dim baudBits As Integer
+            Dim parityBits As Integer
+            Dim airRateBits As Integer
+            Dim packetSizeBits As Integer
+            Dim powerBits As Integer
+            Dim channelRssiBits As Integer
 
-            Dim re_2_1 As Integer
-            Dim re_2_2 As Integer
-            Dim re_2_3 As Integer
-            Dim re_2_4 As Integer
-            Dim re_2_5 As Integer
-            Dim re_2_6 As Integer
-
-
-
-            If ComboBox122.SelectedIndex = 0 Then re_1_1 = &H0
-            If ComboBox122.SelectedIndex = 1 Then re_1_1 = &H20
-            If ComboBox122.SelectedIndex = 2 Then re_1_1 = &H40
-            If ComboBox122.SelectedIndex = 3 Then re_1_1 = &H60
-            If ComboBox122.SelectedIndex = 4 Then re_1_1 = &H80
-            If ComboBox122.SelectedIndex = 5 Then re_1_1 = &HA0
-            If ComboBox122.SelectedIndex = 6 Then re_1_1 = &HC0
-            If ComboBox122.SelectedIndex = 7 Then re_1_1 = &HE0
-
-            If ComboBox120.SelectedIndex = 0 Then re_1_2 = &H0
-            If ComboBox120.SelectedIndex = 1 Then re_1_2 = &H8
-            If ComboBox120.SelectedIndex = 2 Then re_1_2 = &H10
-            If ComboBox120.SelectedIndex = 3 Then re_1_2 = &H0
-
-            If ComboBox121.SelectedIndex = 0 Then re_1_3 = &H0
-            If ComboBox121.SelectedIndex = 1 Then re_1_3 = &H1
-            If ComboBox121.SelectedIndex = 2 Then re_1_3 = &H2
-            If ComboBox121.SelectedIndex = 3 Then re_1_3 = &H3
-            If ComboBox121.SelectedIndex = 4 Then re_1_3 = &H4
-            If ComboBox121.SelectedIndex = 5 Then re_1_3 = &H5
-            If ComboBox121.SelectedIndex = 6 Then re_1_3 = &H6
-            If ComboBox121.SelectedIndex = 7 Then re_1_3 = &H7
+            Dim worCycleBits As Integer
+            Dim worRoleBits As Integer
+            Dim lbtBits As Integer
+            Dim relayBits As Integer
+            Dim tranModeBits As Integer
+            Dim dataRssiBits As Integer
 
 
-            If ComboBox119.SelectedIndex = 0 Then re_1_4 = &H0
-            If ComboBox119.SelectedIndex = 1 Then re_1_4 = &H40
-            If ComboBox119.SelectedIndex = 2 Then re_1_4 = &H80
-            If ComboBox119.SelectedIndex = 3 Then re_1_4 = &HC0
 
-            If ComboBox116.SelectedIndex = 0 Then re_1_5 = &H0
-            If ComboBox116.SelectedIndex = 1 Then re_1_5 = &H1
-            If ComboBox116.SelectedIndex = 2 Then re_1_5 = &H2
-            If ComboBox116.SelectedIndex = 3 Then re_1_5 = &H3
+            If ComboBox122.SelectedIndex = 0 Then baudBits = &H0
+            If ComboBox122.SelectedIndex = 1 Then baudBits = &H20
+            If ComboBox122.SelectedIndex = 2 Then baudBits = &H40
+            If ComboBox122.SelectedIndex = 3 Then baudBits = &H60
+            If ComboBox122.SelectedIndex = 4 Then baudBits = &H80
+            If ComboBox122.SelectedIndex = 5 Then baudBits = &HA0
+            If ComboBox122.SelectedIndex = 6 Then baudBits = &HC0
+            If ComboBox122.SelectedIndex = 7 Then baudBits = &HE0
 
-            If ComboBox123.SelectedIndex = 0 Then re_1_6 = &H0
-            If ComboBox123.SelectedIndex = 1 Then re_1_6 = &H20
+            If ComboBox120.SelectedIndex = 0 Then parityBits = &H0
+            If ComboBox120.SelectedIndex = 1 Then parityBits = &H8
+            If ComboBox120.SelectedIndex = 2 Then parityBits = &H10
+            If ComboBox120.SelectedIndex = 3 Then parityBits = &H0
 
-            If ComboBox117.SelectedIndex = 0 Then re_2_1 = &H0
-            If ComboBox117.SelectedIndex = 1 Then re_2_1 = &H1
-            If ComboBox117.SelectedIndex = 2 Then re_2_1 = &H2
-            If ComboBox117.SelectedIndex = 3 Then re_2_1 = &H3
-            If ComboBox117.SelectedIndex = 4 Then re_2_1 = &H4
-            If ComboBox117.SelectedIndex = 5 Then re_2_1 = &H5
-            If ComboBox117.SelectedIndex = 6 Then re_2_1 = &H6
-            If ComboBox117.SelectedIndex = 7 Then re_2_1 = &H7
-
-            If ComboBox118.SelectedIndex = 0 Then re_2_2 = &H0
-            If ComboBox118.SelectedIndex = 1 Then re_2_2 = &H8
-
-            If ComboBox125.SelectedIndex = 0 Then re_2_3 = &H0
-            If ComboBox125.SelectedIndex = 1 Then re_2_3 = &H10
-
-            If ComboBox126.SelectedIndex = 0 Then re_2_4 = &H0
-            If ComboBox126.SelectedIndex = 1 Then re_2_4 = &H20
-
-            If ComboBox115.SelectedIndex = 0 Then re_2_5 = &H0
-            If ComboBox115.SelectedIndex = 1 Then re_2_5 = &H40
-
-            If ComboBox124.SelectedIndex = 0 Then re_2_6 = &H0
-            If ComboBox124.SelectedIndex = 1 Then re_2_6 = &H80
+            If ComboBox121.SelectedIndex = 0 Then airRateBits = &H0
+            If ComboBox121.SelectedIndex = 1 Then airRateBits = &H1
+            If ComboBox121.SelectedIndex = 2 Then airRateBits = &H2
+            If ComboBox121.SelectedIndex = 3 Then airRateBits = &H3
+            If ComboBox121.SelectedIndex = 4 Then airRateBits = &H4
+            If ComboBox121.SelectedIndex = 5 Then airRateBits = &H5
+            If ComboBox121.SelectedIndex = 6 Then airRateBits = &H6
+            If ComboBox121.SelectedIndex = 7 Then airRateBits = &H7
 
 
-            Dim add As Integer = TextBox547.Text
+            If ComboBox119.SelectedIndex = 0 Then packetSizeBits = &H0
+            If ComboBox119.SelectedIndex = 1 Then packetSizeBits = &H40
+            If ComboBox119.SelectedIndex = 2 Then packetSizeBits = &H80
+            If ComboBox119.SelectedIndex = 3 Then packetSizeBits = &HC0
 
-            Dim Data_pat0 As String
+            If ComboBox116.SelectedIndex = 0 Then powerBits = &H0
+            If ComboBox116.SelectedIndex = 1 Then powerBits = &H1
+            If ComboBox116.SelectedIndex = 2 Then powerBits = &H2
+            If ComboBox116.SelectedIndex = 3 Then powerBits = &H3
 
-            Dim ADDre1 As String = add \ 256
+            If ComboBox123.SelectedIndex = 0 Then channelRssiBits = &H0
+            If ComboBox123.SelectedIndex = 1 Then channelRssiBits = &H20
 
-            Dim ADDre2 As String = add Mod 256
+            If ComboBox117.SelectedIndex = 0 Then worCycleBits = &H0
+            If ComboBox117.SelectedIndex = 1 Then worCycleBits = &H1
+            If ComboBox117.SelectedIndex = 2 Then worCycleBits = &H2
+            If ComboBox117.SelectedIndex = 3 Then worCycleBits = &H3
+            If ComboBox117.SelectedIndex = 4 Then worCycleBits = &H4
+            If ComboBox117.SelectedIndex = 5 Then worCycleBits = &H5
+            If ComboBox117.SelectedIndex = 6 Then worCycleBits = &H6
+            If ComboBox117.SelectedIndex = 7 Then worCycleBits = &H7
+
+            If ComboBox118.SelectedIndex = 0 Then worRoleBits = &H0
+            If ComboBox118.SelectedIndex = 1 Then worRoleBits = &H8
+
+            If ComboBox125.SelectedIndex = 0 Then lbtBits = &H0
+            If ComboBox125.SelectedIndex = 1 Then lbtBits = &H10
+
+            If ComboBox126.SelectedIndex = 0 Then relayBits = &H0
+            If ComboBox126.SelectedIndex = 1 Then relayBits = &H20
+
+            If ComboBox115.SelectedIndex = 0 Then tranModeBits = &H0
+            If ComboBox115.SelectedIndex = 1 Then tranModeBits = &H40
+
+            If ComboBox124.SelectedIndex = 0 Then dataRssiBits = &H0
+            If ComboBox124.SelectedIndex = 1 Then dataRssiBits = &H80
+
+
+            Dim id As Integer = TextBox547.Text
+
+            Dim networkId As String
+
+            Dim idHigh As String = id \ 256
+
+            Dim idLow As String = id Mod 256
 
             If TextBox545.Text > 255 Then
-                Data_pat0 = 255
+                networkId = 255
             Else
-                Data_pat0 = TextBox545.Text
+                networkId = TextBox545.Text
             End If
 
-            Dim Data_patb As String = (re_1_1 + re_1_2 + re_1_3)
-            Dim ADDre As String = (re_1_4 + re_1_5 + re_1_6)
-            Dim sectorSel As String = Mid(ComboBox5.Text, 1, 2)
-            Dim kSel As String = (re_2_1 + re_2_2 + re_2_3 + re_2_4 + re_2_5 + re_2_6)
+            Dim byte6 As String = (baudBits + parityBits + airRateBits)
+            Dim byte7 As String = (packetSizeBits + powerBits + channelRssiBits)
+            Dim channel As String = Mid(ComboBox5.Text, 1, 2)
+            Dim byte9 As String = (worCycleBits + worRoleBits + lbtBits + relayBits + tranModeBits + dataRssiBits)
 
-            Dim w1 As String = "192,0,9," & ADDre1 & "," & ADDre2 & "," & Data_pat0 & "," & Data_patb & "," & ADDre & "," & sectorSel & "," & kSel & ",0,0"
-            Dim Write_CMD() As String = Split(w1, ",", -1)
+            Dim command As String = "192,0,9," & idHigh & "," & idLow & "," & networkId & "," & byte6 & "," & byte7 & "," & channel & "," & byte9 & ",0,0"
+            Dim fields() As String = Split(command, ",", -1)
 
-            If Write_CMD.Length <= 1 OrElse Not RightMsg(Write_CMD) Then
+            If fields.Length <= 1 OrElse Not RightMsg(fields) Then
                 TextBox548.Text = ""
                 TextBox548.Text = "Please Enter right msg"
                 Exit Sub
@@ -359,10 +359,10 @@ Partial Public Class Form1
 
             Timer1.Start()
 
-            Dim data_length As Integer = Write_CMD.Length
-            Dim Write_CMD_byte(data_length - 1) As Byte
-            For i = 0 To Write_CMD.Length - 1
-                Write_CMD_byte(i) = Write_CMD(i)
+            Dim fieldCount As Integer = fields.Length
+            Dim request(fieldCount - 1) As Byte
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
 
             If RS232.IsOpen Then
@@ -377,14 +377,14 @@ Partial Public Class Form1
                 RS232.ReadTimeout = 500
                 RS232.Open()
 
-                RS232.Write(Write_CMD_byte, 0, Write_CMD_byte.Length)
+                RS232.Write(request, 0, request.Length)
 
-                A = 0
-                Dim q As Integer = 0
+                bytesRead = 0
+                Dim received As Integer = 0
                 Do
-                    A = RS232.Read(RCmd, q, 50)
-                    q = q + A
-                    If A > 0 Then
+                    bytesRead = RS232.Read(reply, received, 50)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
 
                         If ComboBox113.Text < 1000 Then
                             CRC.TimeDelay(100)
@@ -392,25 +392,25 @@ Partial Public Class Form1
                             CRC.TimeDelay(50)
                         End If
 
-                        A = RS232.BytesToRead
-                        If A = 0 Then Exit Do
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit Do
                     End If
                 Loop
 
                 TextBox548.Text = ""
-                If hex_u Then
+                If showRaw Then
                     TextBox548.ForeColor = System.Drawing.Color.Black
-                    For i = 0 To q - 1
-                        TextBox548.Text += RCmd(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text += reply(i) & ","
                     Next
 
-                    TextBox548.Text = A
+                    TextBox548.Text = bytesRead
                 Else
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communicating!"
-                    For i = 0 To q - 1
-                        TextBox548.Text += RCmd(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text += reply(i) & ","
                     Next
                 End If
                 RS232.Close()
@@ -438,111 +438,111 @@ Partial Public Class Form1
             ' Same as the RadioButton6 branch, except that the success label reads
             ' "Communication!".
             Timer1.Stop()
-            Dim RCmd(512) As Byte
-            Dim A As Integer
-            Dim hex_u As Boolean
+            Dim reply(512) As Byte
+            Dim bytesRead As Integer
+            Dim showRaw As Boolean
 
-            Dim re_1_1 As Integer
-            Dim re_1_2 As Integer
-            Dim re_1_3 As Integer
-            Dim re_1_4 As Integer
-            Dim re_1_5 As Integer
-            Dim re_1_6 As Integer
+            Dim baudBits As Integer
+            Dim parityBits As Integer
+            Dim airRateBits As Integer
+            Dim packetSizeBits As Integer
+            Dim powerBits As Integer
+            Dim channelRssiBits As Integer
 
-            Dim re_2_1 As Integer
-            Dim re_2_2 As Integer
-            Dim re_2_3 As Integer
-            Dim re_2_4 As Integer
-            Dim re_2_5 As Integer
-            Dim re_2_6 As Integer
-
-
-
-            If ComboBox122.SelectedIndex = 0 Then re_1_1 = &H0
-            If ComboBox122.SelectedIndex = 1 Then re_1_1 = &H20
-            If ComboBox122.SelectedIndex = 2 Then re_1_1 = &H40
-            If ComboBox122.SelectedIndex = 3 Then re_1_1 = &H60
-            If ComboBox122.SelectedIndex = 4 Then re_1_1 = &H80
-            If ComboBox122.SelectedIndex = 5 Then re_1_1 = &HA0
-            If ComboBox122.SelectedIndex = 6 Then re_1_1 = &HC0
-            If ComboBox122.SelectedIndex = 7 Then re_1_1 = &HE0
-
-            If ComboBox120.SelectedIndex = 0 Then re_1_2 = &H0
-            If ComboBox120.SelectedIndex = 1 Then re_1_2 = &H8
-            If ComboBox120.SelectedIndex = 2 Then re_1_2 = &H10
-            If ComboBox120.SelectedIndex = 3 Then re_1_2 = &H0
-
-            If ComboBox121.SelectedIndex = 0 Then re_1_3 = &H0
-            If ComboBox121.SelectedIndex = 1 Then re_1_3 = &H1
-            If ComboBox121.SelectedIndex = 2 Then re_1_3 = &H2
-            If ComboBox121.SelectedIndex = 3 Then re_1_3 = &H3
-            If ComboBox121.SelectedIndex = 4 Then re_1_3 = &H4
-            If ComboBox121.SelectedIndex = 5 Then re_1_3 = &H5
-            If ComboBox121.SelectedIndex = 6 Then re_1_3 = &H6
-            If ComboBox121.SelectedIndex = 7 Then re_1_3 = &H7
+            Dim worCycleBits As Integer
+            Dim worRoleBits As Integer
+            Dim lbtBits As Integer
+            Dim relayBits As Integer
+            Dim tranModeBits As Integer
+            Dim dataRssiBits As Integer
 
 
-            If ComboBox119.SelectedIndex = 0 Then re_1_4 = &H0
-            If ComboBox119.SelectedIndex = 1 Then re_1_4 = &H40
-            If ComboBox119.SelectedIndex = 2 Then re_1_4 = &H80
-            If ComboBox119.SelectedIndex = 3 Then re_1_4 = &HC0
 
-            If ComboBox116.SelectedIndex = 0 Then re_1_5 = &H0
-            If ComboBox116.SelectedIndex = 1 Then re_1_5 = &H1
-            If ComboBox116.SelectedIndex = 2 Then re_1_5 = &H2
-            If ComboBox116.SelectedIndex = 3 Then re_1_5 = &H3
+            If ComboBox122.SelectedIndex = 0 Then baudBits = &H0
+            If ComboBox122.SelectedIndex = 1 Then baudBits = &H20
+            If ComboBox122.SelectedIndex = 2 Then baudBits = &H40
+            If ComboBox122.SelectedIndex = 3 Then baudBits = &H60
+            If ComboBox122.SelectedIndex = 4 Then baudBits = &H80
+            If ComboBox122.SelectedIndex = 5 Then baudBits = &HA0
+            If ComboBox122.SelectedIndex = 6 Then baudBits = &HC0
+            If ComboBox122.SelectedIndex = 7 Then baudBits = &HE0
 
-            If ComboBox123.SelectedIndex = 0 Then re_1_6 = &H0
-            If ComboBox123.SelectedIndex = 1 Then re_1_6 = &H20
+            If ComboBox120.SelectedIndex = 0 Then parityBits = &H0
+            If ComboBox120.SelectedIndex = 1 Then parityBits = &H8
+            If ComboBox120.SelectedIndex = 2 Then parityBits = &H10
+            If ComboBox120.SelectedIndex = 3 Then parityBits = &H0
 
-            If ComboBox117.SelectedIndex = 0 Then re_2_1 = &H0
-            If ComboBox117.SelectedIndex = 1 Then re_2_1 = &H1
-            If ComboBox117.SelectedIndex = 2 Then re_2_1 = &H2
-            If ComboBox117.SelectedIndex = 3 Then re_2_1 = &H3
-            If ComboBox117.SelectedIndex = 4 Then re_2_1 = &H4
-            If ComboBox117.SelectedIndex = 5 Then re_2_1 = &H5
-            If ComboBox117.SelectedIndex = 6 Then re_2_1 = &H6
-            If ComboBox117.SelectedIndex = 7 Then re_2_1 = &H7
-
-            If ComboBox118.SelectedIndex = 0 Then re_2_2 = &H0
-            If ComboBox118.SelectedIndex = 1 Then re_2_2 = &H8
-
-            If ComboBox125.SelectedIndex = 0 Then re_2_3 = &H0
-            If ComboBox125.SelectedIndex = 1 Then re_2_3 = &H10
-
-            If ComboBox126.SelectedIndex = 0 Then re_2_4 = &H0
-            If ComboBox126.SelectedIndex = 1 Then re_2_4 = &H20
-
-            If ComboBox115.SelectedIndex = 0 Then re_2_5 = &H0
-            If ComboBox115.SelectedIndex = 1 Then re_2_5 = &H40
-
-            If ComboBox124.SelectedIndex = 0 Then re_2_6 = &H0
-            If ComboBox124.SelectedIndex = 1 Then re_2_6 = &H80
+            If ComboBox121.SelectedIndex = 0 Then airRateBits = &H0
+            If ComboBox121.SelectedIndex = 1 Then airRateBits = &H1
+            If ComboBox121.SelectedIndex = 2 Then airRateBits = &H2
+            If ComboBox121.SelectedIndex = 3 Then airRateBits = &H3
+            If ComboBox121.SelectedIndex = 4 Then airRateBits = &H4
+            If ComboBox121.SelectedIndex = 5 Then airRateBits = &H5
+            If ComboBox121.SelectedIndex = 6 Then airRateBits = &H6
+            If ComboBox121.SelectedIndex = 7 Then airRateBits = &H7
 
 
-            Dim add As Integer = TextBox547.Text
+            If ComboBox119.SelectedIndex = 0 Then packetSizeBits = &H0
+            If ComboBox119.SelectedIndex = 1 Then packetSizeBits = &H40
+            If ComboBox119.SelectedIndex = 2 Then packetSizeBits = &H80
+            If ComboBox119.SelectedIndex = 3 Then packetSizeBits = &HC0
 
-            Dim Data_pat0 As String
+            If ComboBox116.SelectedIndex = 0 Then powerBits = &H0
+            If ComboBox116.SelectedIndex = 1 Then powerBits = &H1
+            If ComboBox116.SelectedIndex = 2 Then powerBits = &H2
+            If ComboBox116.SelectedIndex = 3 Then powerBits = &H3
 
-            Dim ADDre1 As String = add \ 256
+            If ComboBox123.SelectedIndex = 0 Then channelRssiBits = &H0
+            If ComboBox123.SelectedIndex = 1 Then channelRssiBits = &H20
 
-            Dim ADDre2 As String = add Mod 256
+            If ComboBox117.SelectedIndex = 0 Then worCycleBits = &H0
+            If ComboBox117.SelectedIndex = 1 Then worCycleBits = &H1
+            If ComboBox117.SelectedIndex = 2 Then worCycleBits = &H2
+            If ComboBox117.SelectedIndex = 3 Then worCycleBits = &H3
+            If ComboBox117.SelectedIndex = 4 Then worCycleBits = &H4
+            If ComboBox117.SelectedIndex = 5 Then worCycleBits = &H5
+            If ComboBox117.SelectedIndex = 6 Then worCycleBits = &H6
+            If ComboBox117.SelectedIndex = 7 Then worCycleBits = &H7
+
+            If ComboBox118.SelectedIndex = 0 Then worRoleBits = &H0
+            If ComboBox118.SelectedIndex = 1 Then worRoleBits = &H8
+
+            If ComboBox125.SelectedIndex = 0 Then lbtBits = &H0
+            If ComboBox125.SelectedIndex = 1 Then lbtBits = &H10
+
+            If ComboBox126.SelectedIndex = 0 Then relayBits = &H0
+            If ComboBox126.SelectedIndex = 1 Then relayBits = &H20
+
+            If ComboBox115.SelectedIndex = 0 Then tranModeBits = &H0
+            If ComboBox115.SelectedIndex = 1 Then tranModeBits = &H40
+
+            If ComboBox124.SelectedIndex = 0 Then dataRssiBits = &H0
+            If ComboBox124.SelectedIndex = 1 Then dataRssiBits = &H80
+
+
+            Dim id As Integer = TextBox547.Text
+
+            Dim networkId As String
+
+            Dim idHigh As String = id \ 256
+
+            Dim idLow As String = id Mod 256
 
             If TextBox545.Text > 255 Then
-                Data_pat0 = 255
+                networkId = 255
             Else
-                Data_pat0 = TextBox545.Text
+                networkId = TextBox545.Text
             End If
 
-            Dim Data_patb As String = (re_1_1 + re_1_2 + re_1_3)
-            Dim ADDre As String = (re_1_4 + re_1_5 + re_1_6)
-            Dim sectorSel As String = Mid(ComboBox5.Text, 1, 2)
-            Dim kSel As String = (re_2_1 + re_2_2 + re_2_3 + re_2_4 + re_2_5 + re_2_6)
+            Dim byte6 As String = (baudBits + parityBits + airRateBits)
+            Dim byte7 As String = (packetSizeBits + powerBits + channelRssiBits)
+            Dim channel As String = Mid(ComboBox5.Text, 1, 2)
+            Dim byte9 As String = (worCycleBits + worRoleBits + lbtBits + relayBits + tranModeBits + dataRssiBits)
 
-            Dim w1 As String = "192,0,9," & ADDre1 & "," & ADDre2 & "," & Data_pat0 & "," & Data_patb & "," & ADDre & "," & sectorSel & "," & kSel & ",0,0"
-            Dim Write_CMD() As String = Split(w1, ",", -1)
+            Dim command As String = "192,0,9," & idHigh & "," & idLow & "," & networkId & "," & byte6 & "," & byte7 & "," & channel & "," & byte9 & ",0,0"
+            Dim fields() As String = Split(command, ",", -1)
 
-            If Write_CMD.Length <= 1 OrElse Not RightMsg(Write_CMD) Then
+            If fields.Length <= 1 OrElse Not RightMsg(fields) Then
                 TextBox548.Text = ""
                 TextBox548.Text = "Please Enter right msg"
                 Exit Sub
@@ -550,10 +550,10 @@ Partial Public Class Form1
 
             Timer1.Start()
 
-            Dim data_length As Integer = Write_CMD.Length
-            Dim Write_CMD_byte(data_length - 1) As Byte
-            For i = 0 To Write_CMD.Length - 1
-                Write_CMD_byte(i) = Write_CMD(i)
+            Dim fieldCount As Integer = fields.Length
+            Dim request(fieldCount - 1) As Byte
+            For i = 0 To fields.Length - 1
+                request(i) = fields(i)
             Next
 
             If RS232.IsOpen Then
@@ -568,14 +568,14 @@ Partial Public Class Form1
                 RS232.ReadTimeout = 500
                 RS232.Open()
 
-                RS232.Write(Write_CMD_byte, 0, Write_CMD_byte.Length)
+                RS232.Write(request, 0, request.Length)
 
-                A = 0
-                Dim q As Integer = 0
+                bytesRead = 0
+                Dim received As Integer = 0
                 Do
-                    A = RS232.Read(RCmd, q, 50)
-                    q = q + A
-                    If A > 0 Then
+                    bytesRead = RS232.Read(reply, received, 50)
+                    received = received + bytesRead
+                    If bytesRead > 0 Then
 
                         If ComboBox113.Text < 1000 Then
                             CRC.TimeDelay(100)
@@ -583,25 +583,25 @@ Partial Public Class Form1
                             CRC.TimeDelay(50)
                         End If
 
-                        A = RS232.BytesToRead
-                        If A = 0 Then Exit Do
+                        bytesRead = RS232.BytesToRead
+                        If bytesRead = 0 Then Exit Do
                     End If
                 Loop
 
                 TextBox548.Text = ""
-                If hex_u Then
+                If showRaw Then
                     TextBox548.ForeColor = System.Drawing.Color.Black
-                    For i = 0 To q - 1
-                        TextBox548.Text += RCmd(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text += reply(i) & ","
                     Next
 
-                    TextBox548.Text = A
+                    TextBox548.Text = bytesRead
                 Else
                     PictureBox1.BackColor = Color.Green
                     Label21.BackColor = Color.Green
                     Label21.Text = "Communication!"
-                    For i = 0 To q - 1
-                        TextBox548.Text += RCmd(i) & ","
+                    For i = 0 To received - 1
+                        TextBox548.Text += reply(i) & ","
                     Next
                 End If
                 RS232.Close()

@@ -54,8 +54,8 @@ Partial Public Class Form1
 
             j = fields.Length
             ' Upper bound j + 1 gives j + 2 bytes, one per field plus two trailing slots. With
-            ' address "1", fields holds 6 fields and request holds 8 bytes, with indices 6 and 7 after the
-            ' fields.
+            ' address "1", fields holds 6 fields and request holds 8 bytes, with indices 6 and 7
+            ' after the fields.
             Dim request(j + 1) As Byte
             For i = 0 To fields.Length - 1
                 ' Each field converts implicitly to Byte, so it must be a whole number from 0 to

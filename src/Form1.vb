@@ -96,8 +96,8 @@ Partial Public Class Form1
             ' sent.
             pulseCount = TextBox551.Text * 1
 
-            ' Splits pulseCount into four bytes, most significant first. For example, 305419896 gives
-            ' byte1=18, byte2=52, byte3=86 and byte4=120.
+            ' Splits pulseCount into four bytes, most significant first. For example, 305419896
+            ' gives byte1=18, byte2=52, byte3=86 and byte4=120.
             byte1 = pulseCount \ 16777216
             byte2 = (pulseCount Mod 16777216) \ 65536
             byte3 = (pulseCount Mod 16777216 Mod 65536) \ 256
@@ -119,8 +119,8 @@ Partial Public Class Form1
         Timer1.Start()
 
         fieldCount = fields.Length
-        ' The array has fieldCount + 2 elements. GetCRC is given only the fieldCount payload bytes, and
-        ' the whole array, including the last two bytes, is written.
+        ' The array has fieldCount + 2 elements. GetCRC is given only the fieldCount payload bytes,
+        ' and the whole array, including the last two bytes, is written.
         Dim request(fieldCount + 1) As Byte
         For i = 0 To fields.Length - 1
             ' Each field must be a whole number from 0 to 255 for CByte to accept it.
