@@ -44,7 +44,7 @@ Partial Public Class Form1
                 RS232.BaudRate = 9600
                 RS232.DataBits = 8
                 RS232.Parity = Ports.Parity.None
-                RS232.StopBits = 1
+                RS232.StopBits = Ports.StopBits.One
                 ' ReadTimeout is in milliseconds and applies to each Read call. Non-numeric text
                 ' throws inside the Try and is reported as "Other".
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
@@ -148,7 +148,7 @@ Partial Public Class Form1
                 RS232.BaudRate = 9600
                 RS232.DataBits = 8
                 RS232.Parity = Ports.Parity.None
-                RS232.StopBits = 1
+                RS232.StopBits = Ports.StopBits.One
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
                 RS232.Write(request, 0, request.Length)
@@ -235,7 +235,7 @@ Partial Public Class Form1
                 RS232.BaudRate = 9600
                 RS232.DataBits = 8
                 RS232.Parity = Ports.Parity.None
-                RS232.StopBits = 1
+                RS232.StopBits = Ports.StopBits.One
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
                 RS232.Write(request, 0, request.Length)
@@ -331,7 +331,7 @@ Partial Public Class Form1
                 RS232.BaudRate = ComboBox113.Text
                 RS232.DataBits = 8
                 RS232.Parity = Ports.Parity.None
-                RS232.StopBits = 1
+                RS232.StopBits = Ports.StopBits.One
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
                 RS232.Write(request, 0, request.Length)
@@ -442,7 +442,7 @@ Partial Public Class Form1
                 RS232.BaudRate = ComboBox113.Text
                 RS232.DataBits = 8
                 RS232.Parity = Ports.Parity.None
-                RS232.StopBits = 1
+                RS232.StopBits = Ports.StopBits.One
                 RS232.ReadTimeout = CInt(ComboBox127.Text)
                 RS232.Open()
                 RS232.Write(request, 0, request.Length)
