@@ -94,7 +94,7 @@ Partial Public Class Form1
         Try
             ' Text that is not a number throws here and is reported as "Error" before anything is
             ' sent.
-            pulseCount = TextBox551.Text * 1
+            pulseCount = TextBox551.Text
 
             ' Splits pulseCount into four bytes, most significant first. For example, 305419896
             ' gives byte1=18, byte2=52, byte3=86 and byte4=120.
