@@ -1,7 +1,6 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-
     ''' <summary>
     ''' Sends the baud-rate change frame. The code taken from the ComboBox4 index goes in the eighth
     ''' field, and once a reply arrives ComboBox113 follows it.
